@@ -17,6 +17,7 @@ Public Class AppConfig
         DAYS30_OK
         KEY_NG
         KEY_OK
+        DAYS30_NG
     End Enum
 
     Private _SharedOK As SharedStatus
@@ -275,11 +276,11 @@ Public Class AppConfig
     End Property
 
     Private Sub GetConfig()
-        _AppText = Configuration.ConfigurationSettings.AppSettings("AppText")
-        _AppID = Configuration.ConfigurationSettings.AppSettings("AppID")
-        _InitCanSelectDays = CLng(Configuration.ConfigurationSettings.AppSettings("InitCanSelectDays"))
-        _LogCount = CLng(Configuration.ConfigurationSettings.AppSettings("LogCount"))
-        _InitLoad = CLng(Configuration.ConfigurationSettings.AppSettings("InitLoad"))
+        _AppText = System.Configuration.ConfigurationSettings.AppSettings("AppText")
+        _AppID = System.Configuration.ConfigurationSettings.AppSettings("AppID")
+        _InitCanSelectDays = CLng(System.Configuration.ConfigurationSettings.AppSettings("InitCanSelectDays"))
+        _LogCount = CLng(System.Configuration.ConfigurationSettings.AppSettings("LogCount"))
+        _InitLoad = CLng(System.Configuration.ConfigurationSettings.AppSettings("InitLoad"))
     End Sub
     Private _JVOldLastTime As String      '復旧時にはりつける
 

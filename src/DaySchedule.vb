@@ -75,7 +75,7 @@ Public Class DaySchedule
             For i = 0 To _aYSs.Count - 1
                 Ys = CType(_aYSs.Item(i), JV_YS)
                 For ii = 0 To 2
-                    Grad = Ys.Item(ii)
+                    Grad = Ys.Grd(ii)
                     If Grad.szTitle.Trim <> Nothing Then
                         Buf &= GetGradeCaption(Grad.grade) & Grad.szTitle.Trim & "  "
                     End If

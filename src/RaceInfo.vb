@@ -143,7 +143,7 @@ Public Class RaceInfo
         Dim cs_ As New DataGridViewCellStyle
         Dim cSE As JV_SE
         Dim cRA As JV_RA
-        Dim ci As Long, cj As Long, ck As Long, cl As Long
+        Dim ci As Integer, cj As Integer, ck As Integer, cl As Integer
         Dim arrPres As ArrayList
         Dim cPreSE As JV_SE
         Dim str As String
@@ -566,19 +566,19 @@ Public Class RaceInfo
 
                         'コメント
                         Select Case cSE.Skill_Current.Comment
-                            Case CommentMode.Ana
+                            Case CommentMode.CM_ANAUMA
                                 '穴馬
                                 str = "穴　馬"
-                            Case CommentMode.Gekiso
+                            Case CommentMode.CM_GEKISOU
                                 '激走馬
                                 str = "激走馬"
-                            Case CommentMode.Chui
+                            Case CommentMode.CM_TYUI
                                 '注意馬
                                 str = "注意馬"
-                            Case CommentMode.ChoushiUp
+                            Case CommentMode.CM_TYOUSI_P
                                 '調子アップ
                                 str = "調子＋"
-                            Case CommentMode.Tesen
+                            Case CommentMode.CM_TEPPAN
                                 '鉄板
                                 str = "鉄  板"
                             Case Else
@@ -723,23 +723,23 @@ Public Class RaceInfo
         With Me._grdInfo
 
             Select Case Comment
-                Case CommentMode.Ana
+                Case CommentMode.CM_ANAUMA
                     '穴馬
                     cs.BackColor = Color.LightSalmon
                     cs.ForeColor = Color.Black
-                Case CommentMode.Gekiso
+                Case CommentMode.CM_GEKISOU
                     '激走馬
                     cs.BackColor = Color.Red
                     cs.ForeColor = Color.White
-                Case CommentMode.Chui
+                Case CommentMode.CM_TYUI
                     '注意馬
                     cs.BackColor = Color.Yellow
                     cs.ForeColor = Color.Black
-                Case CommentMode.ChoushiUp
+                Case CommentMode.CM_TYOUSI_P
                     '調子アップ
                     cs.BackColor = Color.White
                     cs.ForeColor = Color.Blue
-                Case CommentMode.Tesen
+                Case CommentMode.CM_TEPPAN
                     '鉄板
                     cs.BackColor = Color.Red
                     cs.ForeColor = Color.Black

@@ -145,7 +145,7 @@ Public Class frmDaysSelect
                     .Rows(DayOfWeek).Cells(0).Style = cell_style
 
                     'Column1
-                    DateOfText = DayScheduleWork.Item(False)
+                    DateOfText = DayScheduleWork.CorCaption(False)
                     .Item(1, DayOfWeek).Value = DateOfText
                     'Column2
                     DateOfText = DayScheduleWork.GRDCaption()

@@ -54,7 +54,7 @@ Partial Public Class frmMain
         Select Case NextGettingMode
             Case GettingMode.LoadNone
                 barLabelProg.Text = ""
-            Case GettingMode.LoadFirst
+            Case GettingMode.LoadCoV
                 barLabelProg.Text = ""
                 barProg.Visible = True
                 '初回データ取得　０Ｂ１２へ
@@ -168,14 +168,14 @@ Partial Public Class frmMain
 
         ' The selector is a fixed value, so only LoadRaceFromToMode runs. Changing this expression
         ' picks another mode. Case Else ends the process at once.
-        Select Case Load_mode.FromToRace
-            Case Load_mode.Share
+        Select Case NOW_LOAD_MODE
+            Case Load_mode.LoadShare
                 LoadShareMode()
-            Case Load_mode.Until
+            Case Load_mode.LoadUntil
                 LoadUntilMode()
-            Case Load_mode.FromTo
+            Case Load_mode.LoadFromTo
                 LoadFromToMode()
-            Case Load_mode.FromToRace
+            Case Load_mode.LoadRaceFromTo
                 LoadRaceFromToMode()
             Case Else
                 End

@@ -407,6 +407,59 @@ Partial Public Class frmMain
     End Sub
 
 
+    ''' <summary> JV-Linkの初期化 </summary>
+    ''' <returns>True→失敗</returns>
+    Private Function JVIniting() As Boolean
+        Dim rtn As Long = JVLink.JVInit(SID_SW)
+        LogOut("JVLink.JVInit rtn=" & rtn, Nothing)
+        Return rtn <> 0
+    End Function
+
+    Private Sub JVClose(ByVal Reason As String)
+        LogOut("JVLink.JVClose " & Reason, Nothing)
+        JVLink.JVClose()
+    End Sub
+
+    ''' <summary> 開いているJV-Linkの全ﾚｺｰﾄﾞを読込み、ﾛｰｶﾙに保存して次のJVLink処理へ </summary>
+    Private Sub JVGets()
+        Dim rtn As Long
+        Dim buff As String
+        Dim size As Integer
+        Dim fname As String
+
+        ErrGetting = False
+        JVNowRead = New JVReadData
+        Do
+            rtn = JVLink.JVRead(buff, size, fname)
+            Select Case rtn
+                Case Is > 0
+                    'ﾚｺｰﾄﾞ種別ごとに格納
+                    Select Case buff.Substring(0, 2)
+                        Case "YS" : JVNowRead.YS.Add(New JV_YS(buff))
+                        Case "RA" : JVNowRead.RA.Add(New JV_RA(buff))
+                        Case "SE" : JVNowRead.SE.Add(New JV_SE(buff))
+                        Case "HR" : JVNowRead.HR.Add(New JV_HR(buff))
+                        Case "DM" : JVNowRead.DM.Add(New JV_DM(buff))
+                    End Select
+                Case -1
+                    'ﾌｧｲﾙの切り替わり
+                Case -3
+                    'ﾀﾞｳﾝﾛｰﾄﾞ中
+                    Application.DoEvents()
+                Case 0
+                    '全ﾌｧｲﾙ読込終了
+                    Exit Do
+                Case Else
+                    ErrGetting = True
+                    LogOut("○JVLink.JVRead rtn=" & rtn & " " & modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVGets), Nothing)
+                    Exit Do
+            End Select
+        Loop
+
+        JVNowRead.SaveDataLab(barProg, barLabelProg, DLModeISCov)
+        RaiseEvent EndJVGetting()
+    End Sub
+
     Private Sub btnEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnd.Click
         Me.Close()
     End Sub
@@ -440,7 +493,7 @@ Partial Public Class frmMain
     Private Sub ShowDayTab(ByVal rtnDays As ArrayList)
         Me.Cursor = Cursors.WaitCursor
 
-        Dim i As Long
+        Dim i As Integer
         Dim Buf As String
         Dim cDSch As DaySchedule
         Try
@@ -490,7 +543,7 @@ Partial Public Class frmMain
     Private Sub ShowDaySchedule(ByVal cDSch As DaySchedule)
 
 
-        Dim i As Long
+        Dim i As Integer
 
         Dim grdNewDay As New scrGrid
 
@@ -547,8 +600,8 @@ Partial Public Class frmMain
                 Dim RA As JV_RA
                 Dim Info As JVData.RECORD_COMMON
 
-                Dim rno As Long
-                Dim c As Long
+                Dim rno As Integer
+                Dim c As Integer
 
                 If aReturn.Count > 0 Then
                     .ColumnCount = cDSch.aYSs.Count

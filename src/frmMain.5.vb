@@ -81,7 +81,7 @@ Partial Public Class frmMain
 
         Dim grdS As scrGrid = grdSort
         Try
-            Dim plngArg As Long
+            Dim plngArg As Integer
             Dim plngOrder As Long
             'asc(0) or desc(1)
             Select Case SortKey
@@ -94,7 +94,7 @@ Partial Public Class frmMain
                 Case SortMode.SortNo
                     plngArg = 6
                     plngOrder = ListSortDirection.Ascending
-                Case SortMode.SortOrder
+                Case SortMode.SortSkill
                     plngArg = 10
                     plngOrder = ListSortDirection.Descending
                 Case Else
@@ -144,6 +144,11 @@ Partial Public Class frmMain
             TabDaysHideOrDisp(True)
         End If
 
+    End Sub
+
+    Private Sub grdRace_DblClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        '前走ﾚｰｽの表示
+        ShowPreRA()
     End Sub
 
     ''' <summary>

@@ -290,21 +290,21 @@ Partial Public Class frmMain
             ' This mode shows 32 to 50 and leaves the other columns as they were.
             If ShowALL Then
                 '全部
-                For lngCnt As Long = 32 To 50
+                For lngCnt As Integer = 32 To 50
                     .Columns(lngCnt).Visible = True
                 Next lngCnt
             Else
                 '拡張以降
-                For lngCnt As Long = 13 To 50
+                For lngCnt As Integer = 13 To 50
                     .Columns(lngCnt).Visible = False
                 Next lngCnt
                 '基本項目
-                For lngCnt As Long = 49 To 50
+                For lngCnt As Integer = 49 To 50
                     .Columns(lngCnt).Visible = True
                 Next lngCnt
                 '算出項目
                 If chkShowCalc.Checked Then
-                    For lngCnt As Long = 38 To 40
+                    For lngCnt As Integer = 38 To 40
                         .Columns(lngCnt).Visible = True
                     Next lngCnt
                 End If

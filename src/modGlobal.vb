@@ -102,6 +102,14 @@ Module modGlobal
 
     Public Const COL_PILLAR As Integer = 51
 
+    '脚質(SEの確定脚質コード)
+    Public Enum ChakuKa As Integer
+        Nige = 1    '逃
+        Senko = 2   '先
+        Sasi = 3    '差
+        Oikomi = 4  '追
+    End Enum
+
 
 
     'メソッド
@@ -538,6 +546,83 @@ Module modGlobal
         End Try
 
         Return RAItem
+    End Function
+
+    ''' <summary>
+    ''' 日付ﾌｫﾙﾀﾞ(GetDayDir)のうちsSearchに合うﾌｧｲﾙから、ﾚｺｰﾄﾞ行を全て返す。
+    ''' sSearchはExistRAと同じく、開催回・日目を?で表したﾌｧｲﾙ名
+    ''' </summary>
+    Private Function GetLocalLines(ByVal DataDir As String, ByVal YMD As DateTime, ByVal sSearch As String) As System.Collections.ArrayList
+        Dim aLines As New System.Collections.ArrayList
+        Try
+            Dim sDir As String = GetDayDir(DataDir, YMD)
+
+            If IO.Directory.Exists(sDir) Then
+                For Each sFile As String In IO.Directory.GetFiles(sDir, sSearch)
+                    Dim sr As New System.IO.StreamReader(sFile)
+                    Do While Not sr.EndOfStream
+                        Dim ReadLine As String = sr.ReadLine()
+                        If ReadLine.Length > LIMIT_LEN Then aLines.Add(ReadLine)
+                    Loop
+                    sr.Close()
+                Next
+            End If
+        Catch ex As Exception
+            MessageBox.Show("ﾚｰｽ情報の取得(ﾛｰｶﾙ)に失敗しました。" & vbCrLf & ex.Message, "ﾚｰｽ情報の取得に失敗(ﾛｰｶﾙ)", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            LogOut("○ﾛｰｶﾙ情報の取得に失敗 GetLocalLines sSearch=" & sSearch, ex.Message)
+        End Try
+        Return aLines
+    End Function
+
+    ''' <summary>ﾚｰｽのﾏｲﾆﾝｸﾞ予想(DM)。ないときはNothing</summary>
+    Public Function GetDM(ByVal YMD As DateTime, ByVal Cor As String, ByVal RaceNo As String) As JV_DM
+        For Each ReadLine As String In GetLocalLines(cAppConfig.DM_0B13Dir, YMD, "DM" & YMD.ToString("yyyyMMdd") & Cor & "????" & RaceNo)
+            Try
+                Return New JV_DM(ReadLine)
+            Catch ex As Exception
+                LogOut("○ﾛｰｶﾙDM情報が不正です。YMD=" & YMD, ex.Message)
+            End Try
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>開催日の全ﾚｰｽのﾏｲﾆﾝｸﾞ予想(DM)</summary>
+    Public Function GetDMs(ByVal DaySCH As DaySchedule) As System.Collections.ArrayList
+        Dim aDMs As New System.Collections.ArrayList
+        For Each ReadLine As String In GetLocalLines(cAppConfig.DM_0B13Dir, DaySCH.YMD, "DM" & DaySCH.YMD.ToString("yyyyMMdd") & "????????")
+            Try
+                aDMs.Add(New JV_DM(ReadLine))
+            Catch ex As Exception
+                LogOut("○ﾛｰｶﾙDM情報が不正です。YMD=" & DaySCH.YMD, ex.Message)
+            End Try
+        Next
+        Return aDMs
+    End Function
+
+    ''' <summary>ﾚｰｽの払戻(HR)。ないときはNothing</summary>
+    Public Function GetHR(ByVal YMD As DateTime, ByVal Cor As String, ByVal RaceNo As String) As JV_HR
+        For Each ReadLine As String In GetLocalLines(cAppConfig.HRDir, YMD, "HR" & YMD.ToString("yyyyMMdd") & Cor & "????" & RaceNo)
+            Try
+                Return New JV_HR(ReadLine)
+            Catch ex As Exception
+                LogOut("○ﾛｰｶﾙHR情報が不正です。YMD=" & YMD, ex.Message)
+            End Try
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>ﾚｰｽの出走馬(SE)を全て返す</summary>
+    Public Function GetSEs(ByVal YMD As DateTime, ByVal Cor As String, ByVal RaceNo As String) As System.Collections.ArrayList
+        Dim aSEs As New System.Collections.ArrayList
+        ' SEのﾌｧｲﾙ名はﾚｰｽ番号の後に馬番と血統登録番号が続く
+        For Each ReadLine As String In GetLocalLines(cAppConfig.SEDir, YMD, "SE" & YMD.ToString("yyyyMMdd") & Cor & "????" & RaceNo & "*")
+            Try
+                aSEs.Add(New JV_SE(ReadLine))
+            Catch ex As Exception
+                LogOut("○ﾛｰｶﾙSE情報が不正です。YMD=" & YMD, ex.Message)
+            End Try
+        Next
+        Return aSEs
     End Function
 
     Public Function ExistRA(ByVal datTarget As DateTime) As Boolean

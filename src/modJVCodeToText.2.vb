@@ -176,7 +176,7 @@ Partial Module modJVCodeToText
             RaceTit = RaceTit.PadLeft(2) & "R "
 
             ' vbCr splits the title into two lines. The second line is indented four spaces.
-            RaceTit = RaceTit & .hondai(7).Trim & vbCr
+            RaceTit = RaceTit & .Title(7).Trim & vbCr
             RaceTit = RaceTit & "    " & pstr
 
             GradeCap = GetGradeCaption(.Grade)
@@ -207,7 +207,7 @@ Partial Module modJVCodeToText
         With RA
             ' A blank main title falls back to race type plus condition. The "M/d" date has no
             ' zero padding, as in 3/13.
-            If .hondai(7).Trim = vbNullString Then
+            If .Title(7).Trim = vbNullString Then
                 TotalStr = GetRaceSyubetu(CStr(.Race_code))
 
                 For i = 0 To 5
@@ -219,7 +219,7 @@ Partial Module modJVCodeToText
 
                 GetRaceSimpleName = .Info.mDate.ToString("M/d") & " " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & .Info.RaceNo & "R " & TotalStr & JyokenStr
             Else
-                GetRaceSimpleName = .Info.mDate.ToString("M/d") & " " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & .Info.RaceNo & "R " & .hondai(7)
+                GetRaceSimpleName = .Info.mDate.ToString("M/d") & " " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & .Info.RaceNo & "R " & .Title(7)
             End If
         End With
 
@@ -234,7 +234,7 @@ Partial Module modJVCodeToText
         With RA
             ' A blank main title falls back to race type plus condition, separated by a space. The
             ' title form has two spaces after "R".
-            If .hondai(7).Trim = vbNullString Then
+            If .Title(7).Trim = vbNullString Then
                 TotalStr = GetRaceSyubetu(CStr(.Race_code))
 
                 For i = 0 To 5
@@ -246,7 +246,7 @@ Partial Module modJVCodeToText
 
                 GetRaceSimpleNameNoDate = .Info.Kai & "回 " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & " " & .Info.RaceNo & "R " & TotalStr & " " & JyokenStr
             Else
-                GetRaceSimpleNameNoDate = .Info.Kai & "回 " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & " " & .Info.RaceNo & "R  " & .hondai(7)
+                GetRaceSimpleNameNoDate = .Info.Kai & "回 " & CourseName(.Info.Cor, CorNameStyle.Char2Name) & " " & .Info.RaceNo & "R  " & .Title(7)
             End If
         End With
 

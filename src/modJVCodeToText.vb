@@ -5,7 +5,7 @@ Partial Module modJVCodeToText
         ' Day codes start at Saturday ("1"), and "3" is a holiday. An unknown code gives the "未"
         ' form of the chosen style, and a Style value not listed assigns no text.
         Select Case Style
-            Case WeekDayTextStyle.NormalStyle
+            Case WeekDayTextStyle.CollectStyle
                 Select Case Yobi
                     Case "1" : WeekDayText = "土曜日"
                     Case "2" : WeekDayText = "日曜日"
@@ -29,7 +29,7 @@ Partial Module modJVCodeToText
                     Case "8" : WeekDayText = "金"
                     Case Else : WeekDayText = "未"
                 End Select
-            Case WeekDayTextStyle.SimpleKakkoStyle
+            Case WeekDayTextStyle.SignedStyle
                 Select Case Yobi
                     Case "1" : WeekDayText = "(土)"
                     Case "2" : WeekDayText = "(日)"
@@ -42,6 +42,29 @@ Partial Module modJVCodeToText
                     Case Else : WeekDayText = "(未)"
                 End Select
         End Select
+    End Function
+
+    '競馬場名
+    Public Function CourseName(ByVal Cor As String, ByVal Style As CorNameStyle) As String
+        ' 中央競馬の10場(01～10)のみ。場名が2文字のため、Char3Nameも2文字で返す
+        Select Case Cor
+            Case "01" : CourseName = "札幌"
+            Case "02" : CourseName = "函館"
+            Case "03" : CourseName = "福島"
+            Case "04" : CourseName = "新潟"
+            Case "05" : CourseName = "東京"
+            Case "06" : CourseName = "中山"
+            Case "07" : CourseName = "中京"
+            Case "08" : CourseName = "京都"
+            Case "09" : CourseName = "阪神"
+            Case "10" : CourseName = "小倉"
+            Case Else : CourseName = ""
+        End Select
+        ' 1文字は頭文字。中山と重なる中京は「名」
+        If Style = CorNameStyle.Char1Name Then
+            If Cor = "07" Then Return "名"
+            CourseName = Left(CourseName, 1)
+        End If
     End Function
 
     'グレード
@@ -112,7 +135,7 @@ Partial Module modJVCodeToText
             ' A graded race shows its 10-character short name narrowed to half-width; otherwise
             ' the first class code found is used.
             If .Grade <> vbNullString Then
-                W = StrConv(.NameRyakusyou10, vbNarrow)
+                W = StrConv(.Title(7), vbNarrow)
             Else
                 lCnt = 0
                 ' Scans mClass slots 0 to 5 and stops at the first non-empty one, even if that
