@@ -423,8 +423,7 @@ Public Class RaceInfo
                         cs_.Alignment = DataGridViewContentAlignment.MiddleRight
 
                         ' The predicted place comes from the SE entry when it is set,
-                        ' otherwise from _DM at the row index. So _DM entries must follow row
-                        ' order (runner number minus one).
+                        ' otherwise from _DM by runner number, the index JV_DM stores it under.
                         If Not cSE.mining_order = 0 Then
                             Me._grdInfo.Item(4, cj).Value = IIf(cSE.mining_order = 0, Nothing, cSE.mining_order)
                             Me.FillCellColorB(CLng(cSE.mining_order), 4, cj, cs_)
@@ -433,9 +432,9 @@ Public Class RaceInfo
                             Me._grdInfo.Item(5, cj).Value = IIf(cSE.mining = 0, Nothing, cSE.mining.ToString("0m00s00"))
                         Else
                             If Not _DM Is Nothing Then
-                                Me._grdInfo.Item(4, cj).Value = IIf(_DM.Mining(cj) = 0, Nothing, _DM.Mining(cj))
-                                Me.FillCellColorB(CLng(_DM.Mining(cj)), 4, cj, cs_)
-                                Me._grdInfo.Item(5, cj).Value = IIf(_DM.Mining(cj) = 0, Nothing, _DM(cj).ToString("0m00s00"))
+                                Me._grdInfo.Item(4, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM.Mining(cSE.UNO))
+                                Me.FillCellColorB(CLng(_DM.Mining(cSE.UNO)), 4, cj, cs_)
+                                Me._grdInfo.Item(5, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM(cSE.UNO).ToString("0m00s00"))
                             End If
                         End If
 

@@ -189,6 +189,8 @@ Public Class frmDaysSelect
         _YS = New ArrayList()
         Try
             sFiles = IO.Directory.GetFiles(IO.Path.Combine(cAppConfig.YSDir, sYear))
+            '開催場の列(DaySchedule.GetCol)と同じ場ｺｰﾄﾞ順にする
+            Array.Sort(sFiles)
             For Each sFile In sFiles
                 sr = New IO.StreamReader(sFile)
                 sLine = Nothing

@@ -23,6 +23,7 @@ Partial Public Class frmMain
         'ｷｬﾝｾﾙボタン押下
         LogOut("○Loadｷｬﾝｾﾙ　frmMain_CancelJVGetting frmMain_EndJVGetting NextGettingMode=" & NextGettingMode, Nothing)
 
+        Canceled = True
         'JVLinkのクローズ
         JVClose("frmMain_CancelJVGetting")
 
@@ -149,6 +150,8 @@ Partial Public Class frmMain
         End If
 
         LogOut("■■■終了■■■", Nothing)
+
+        If Not cAppConfig.DontSaveSettings Then cAppConfig.SaveSettings()
 
         ' Must stay last. The window position and fetch time above are written into cAppConfig
         ' before it is released.

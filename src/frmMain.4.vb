@@ -267,6 +267,37 @@ Partial Public Class frmMain
 
     End Function
 
+    ''' <summary> ﾀﾞｳﾝﾛｰﾄﾞの進捗。全ﾌｧｲﾙのﾀﾞｳﾝﾛｰﾄﾞ後に読込み、JV-Linkを閉じる </summary>
+    Private Sub tmrOpen_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrOpen.Tick
+        Try
+            Dim rtn As Long = JVLink.JVStatus()
+            If rtn < 0 Then
+                tmrOpen.Enabled = False
+                Call modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVStatus)
+            ElseIf rtn < dcnt Then
+                barProg.Value = CInt(rtn)
+                barLabelProg.Text = "DataLab.ﾃﾞｰﾀﾀﾞｳﾝﾛｰﾄﾞ中...(" & rtn & "/" & dcnt & ")"
+            Else
+                tmrOpen.Enabled = False
+                btnDays.Enabled = True
+                barProg.Value = 0
+                barProg.Visible = False
+                barLabelProg.Text = "DataLab.ﾃﾞｰﾀﾀﾞｳﾝﾛｰﾄﾞ完了"
+                DLFinished = True
+
+                JVGets()
+                Call JVClose("tmrOpen_Tick dcnt=" & dcnt)
+            End If
+        Catch ex As Exception
+            tmrOpen.Enabled = False
+            MessageBox.Show(ex.Message, "JVLinkﾃﾞｰﾀﾀﾞｳﾝﾛｰﾄﾞｴﾗｰ", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            LogOut("○JVLinkﾃﾞｰﾀﾀﾞｳﾝﾛｰﾄﾞに失敗", ex.Message)
+
+            Call JVClose("tmrOpen_Tick - Exception")
+            RaiseEvent CancelJVGetting()
+        End Try
+    End Sub
+
     Private Sub WaitProc()
         '前回の処理が完了するまで待つ
         Do Until Me.tmrOpen.Enabled = False
@@ -417,6 +448,8 @@ Partial Public Class frmMain
 
     Private Sub JVClose(ByVal Reason As String)
         LogOut("JVLink.JVClose " & Reason, Nothing)
+        'ﾀﾞｳﾝﾛｰﾄﾞ中なのは次のJVLink処理が開いたものなので閉じない
+        If tmrOpen.Enabled Then Exit Sub
         JVLink.JVClose()
     End Sub
 
@@ -462,6 +495,32 @@ Partial Public Class frmMain
 
     Private Sub btnEnd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnd.Click
         Me.Close()
+    End Sub
+
+    Private Sub btnJVSetKey_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnJVSetKey.Click
+        JVLink.JVSetUIProperties()
+    End Sub
+
+    ''' <summary>
+    ''' 期間を選んでDataLab.ﾃﾞｰﾀを再取得する
+    ''' </summary>
+    Private Sub btnReget_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReget.Click
+        With frmDayRange
+            If .ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+
+            LogOut("○DataLab.再取得 DatFrom=" & .DatFrom.ToString("yyyyMMdd"), Nothing)
+            Me.Enabled = False
+            barHelp.Text = "DataLab.ﾃﾞｰﾀを再取得しています。[蓄積差分ﾃﾞｰﾀ]"
+            NextGettingMode = GettingMode.LoadNone
+
+            IsReget = True
+            mRegetFromTime = .DatFrom.ToString("yyyyMMdd") & "000000"
+            If ExecLoading(mRegetFromTime) Then
+                '取得しない
+                barHelp.Text = Nothing
+                Me.Enabled = True
+            End If
+        End With
     End Sub
 
     ''' <summary>

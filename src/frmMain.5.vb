@@ -390,7 +390,8 @@ Partial Public Class frmMain
         tabDays.TabPages.Remove(tabDays.SelectedTab)
     End Sub
 
-    Private Sub tabDay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDay.Click
+    Private Sub tabDay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDay.Click, tabDays.Click, tabDays.SelectedIndexChanged
+        TabDaysHideOrDisp(False)
     End Sub
 
     Private Sub CloseOtherDays_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseOtherDays.Click
@@ -445,7 +446,7 @@ Partial Public Class frmMain
     ''' Fires only when tabRaces is owner-drawn. Tab colours and captions come only from this
     ''' handler.
     ''' </summary>
-    Private Sub tabRaces_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles tabRaces.DrawItem
+    Private Sub tabRaces_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles tabRaces.DrawItem, tabDays.DrawItem
         Dim tbcTab As TabControl = CType(sender, TabControl)
         Dim Text As String = tbcTab.TabPages(e.Index).Text
         Dim brushFont As Brush
@@ -474,6 +475,25 @@ Partial Public Class frmMain
             e.Graphics.DrawString(Text, e.Font, brushFont, crRect, stf)
         Catch ex As Exception
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' ﾎｲｰﾙで選択中のﾚｰｽ情報(なければ開催日)のｸﾞﾘｯﾄﾞをｽｸﾛｰﾙする
+    ''' </summary>
+    Private Sub frmMain_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+        Dim tabScroll As TabPage = If(tabRaces.SelectedTab, tabDays.SelectedTab)
+        If tabScroll Is Nothing Then Exit Sub
+        For Each conScroll As Control In tabScroll.Controls
+            If TypeOf conScroll Is scrGrid Then
+                With CType(conScroll, scrGrid)
+                    If .CurrentCell Is Nothing Then Exit Sub
+                    '選択ｾﾙをﾎｲｰﾙの行数だけ動かし、見える位置までｽｸﾛｰﾙさせる
+                    .CurrentCell = .Item(.CurrentCell.ColumnIndex, Math.Max(0, Math.Min(.RowCount - 1, _
+                        .CurrentCell.RowIndex - (e.Delta \ 120) * SystemInformation.MouseWheelScrollLines)))
+                End With
+                Exit Sub
+            End If
+        Next
     End Sub
 
     Private Sub tabRaces_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabRaces.SelectedIndexChanged
@@ -626,6 +646,8 @@ Partial Public Class frmMain
             ' Only the current year's folder is scanned. A missing folder throws, shows the dialog
             ' and returns an empty list.
             Dim aFile As String() = Directory.GetFiles(Path.Combine(modGlobal.cAppConfig.YSDir, sYear))
+            '開催場の列(DaySchedule.GetCol)と同じ場ｺｰﾄﾞ順にする
+            Array.Sort(aFile)
 
             For Each sFile As String In aFile
 

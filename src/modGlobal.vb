@@ -665,9 +665,12 @@ Module modGlobal
     '-----APIの宣言
     ' 文字列演奏
     '------音楽を再生する
-    Public Declare Function PlaySound Lib "winmm.dll" Alias "PlaySound" ( _
+    ' winmm.dllは使えないため、終了通知サウンド(notify)をバックグラウンドで鳴らす
+    Public Function PlaySound( _
           ByVal pszSound As String, _
           ByVal hModule As Integer, _
           ByVal dwFlags As Integer) As Integer
+        My.Computer.Audio.Play(My.Resources.notify, AudioPlayMode.Background)
+    End Function
 
 End Module

@@ -134,7 +134,6 @@ Namespace AxJVDTLabLib
                 If _FileNo >= _Files.Count Then Return 0
                 If Not File.Exists(CachePath(_Files(_FileNo))) Then Return -3
                 _Lines = ReadRecords(CachePath(_Files(_FileNo)))
-                _LineNo = 0
             End If
             If _LineNo < _Lines.Count Then
                 buff = _Lines(_LineNo)
@@ -144,6 +143,7 @@ Namespace AxJVDTLabLib
                 Return size
             End If
             _Lines = Nothing
+            _LineNo = 0
             _FileNo += 1
             If _FileNo >= _Files.Count Then Return 0
             Return -1
@@ -153,6 +153,7 @@ Namespace AxJVDTLabLib
             _Files.Clear()
             _FileNo = 0
             _Lines = Nothing
+            _LineNo = 0
             Return 0
         End Function
 
