@@ -116,7 +116,7 @@ Public Class frmDaysSelect
                     If DayScheduleWork.YMD >= GetNextSCH(Today) Then
                         If SelectedRowNTS = 0 Then
                             ' Stored as r + 1 so that 0 means no upcoming day; FocusThisWeek skips
-                            ' 0 and uses the value as the row index.
+                            ' 0 and focuses row value - 1.
                             SelectedRowNTS = r + 1
                         End If
                     End If
@@ -310,8 +310,8 @@ Public Class frmDaysSelect
                 End If
 
                 ' Guards against a row index left over from a longer list.
-                If RowThisWeek <= .RowCount - 1 Then
-                    .CurrentCell = .Rows(RowThisWeek).Cells(0)
+                If RowThisWeek <= .RowCount Then
+                    .CurrentCell = .Rows(RowThisWeek - 1).Cells(0)
                 End If
             End With
 

@@ -565,6 +565,8 @@ Partial Public Class frmMain
                     rbtnMining.Checked = True
                 Case SortMode.SortNo
                     rbtnNo.Checked = True
+                Case SortMode.SortSkill
+                    rbtnSkill.Checked = True
                 Case Else
                     rbtnSortDefault.Checked = True
             End Select

@@ -69,9 +69,11 @@ Public Class JobTests
     Public Sub Days_OpensChosenDaysAndCancelOpensNone()
         Dim f As frmMain = StartApp()
         Dim listed As New List(Of String)
+        Dim current As Integer = -1
         Dim ans As New Answerer(Function(dlg)
                                     Dim d As frmDaysSelect = TryCast(dlg, frmDaysSelect)
                                     If d Is Nothing Then Return False
+                                    current = d.grdDays.CurrentCell.RowIndex
                                     For r As Integer = 0 To d.grdDays.RowCount - 1
                                         listed.Add(d.grdDays.Item(0, r).Value & "|" & d.grdDays.Item(1, r).Value & "|" & d.grdDays.Item(2, r).Value)
                                     Next
@@ -83,6 +85,8 @@ Public Class JobTests
                                 End Function)
         ans.Run(Sub() f.btnDays.PerformClick())
         Assert.Equal(4, listed.Count)
+        ' 今週の最初の開催日(土曜)の行にﾌｫｰｶｽする
+        Assert.Equal(2, current)
         Assert.Contains(listed, Function(s) s.EndsWith("|5回中山5日目  5回阪神5日目|G3冬至ステークス  "))
         Assert.Equal(2, f.tabDays.TabCount)
         Assert.Equal(ThisSaturday.AddDays(-14).ToString("M/d(ddd)"), f.tabDays.TabPages(0).Text)
@@ -137,6 +141,11 @@ Public Class JobTests
         Assert.Equal(SortOrder.Ascending, grid.SortOrder)
         Assert.Equal(6, grid.SortedColumn.Index)
         f.SortModeSkill.PerformClick()
+        Assert.Equal({50, 48, 48, 45}, column(10))
+        ' 別のﾚｰｽﾀﾌﾞ(阪神1R)を選んで戻っても能力数値順のまま
+        DoubleClickCell(GridOf(f.tabDays.SelectedTab), 1, 0)
+        f.tabRaces.SelectedIndex = 0
+        Assert.True(f.rbtnSkill.Checked)
         Assert.Equal({50, 48, 48, 45}, column(10))
         f.SortModeDefault.PerformClick()
         Assert.Equal({1, 2, 3, 4}, column(2))
