@@ -520,6 +520,7 @@ Public Class AppConfig
             _JVOldLastTime = NowSettings.JVLinkLastTime
 
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             LogOut("Settingﾌｧｲﾙ読み込みに失敗", ex.Message)
             NowSettings.JVLinkLastTime = Now.AddDays(InitCanSelectDays * -1).ToString("yyyyMMddhhmmss")
             JVNoLastTime = True

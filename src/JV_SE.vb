@@ -387,13 +387,13 @@ Public Class JV_SE
     End Property
 
     'Byte[3] 着差 3件分
-    Default Public Property cyakusa(ByVal Index As Long) As Integer
+    Default Public Property cyakusa(ByVal Index As Long) As String
         Get
             ' This is the Default property, so indexing an instance directly, x(i), reads
             ' cyakusa(i). The record fills indexes 1 to 3 and leaves slot 0 empty.
             Return _cyakusa(Index)
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As String)
             _cyakusa(Index) = Value
         End Set
     End Property
@@ -762,6 +762,7 @@ Public Class JV_SE
                 If UNO > .UNO Then Return 1
                 If UNO = .UNO Then
                     If szName > .szName Then Return -1
+                    If szName = .szName Then Return 0
                     Return 1
                 End If
                 If UNO < .UNO Then Return -1

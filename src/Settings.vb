@@ -65,7 +65,7 @@ Public Class Settings
             Return Me._DontHideTabShowDays
         End Get
         Set(ByVal value As Boolean)
-            Me._DontHideTabShowDays = False
+            Me._DontHideTabShowDays = value
         End Set
     End Property
 

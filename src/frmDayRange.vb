@@ -44,6 +44,7 @@ Public Class frmDayRange
             Me.Close()
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "月選択", MessageBoxButtons.OK, MessageBoxIcon.Error)
             cboMonthes.SelectedIndex = -1
         End Try
     End Sub
@@ -60,7 +61,7 @@ Public Class frmDayRange
         rbtnThisWeek.Checked = True
     End Sub
 
-    Private Sub cboMonthes_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboMonthes_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMonthes.SelectedIndexChanged
         If cboMonthes.SelectedIndex > -1 Then rbtnMonthSelect.Checked = True
     End Sub
 

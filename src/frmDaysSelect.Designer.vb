@@ -78,7 +78,7 @@ Partial Class frmDaysSelect
 		Me.btnThisWeek.Name = "btnThisWeek"
 		Me.btnThisWeek.Size = New System.Drawing.Size(84, 27)
 		Me.btnThisWeek.TabIndex = 9
-		Me.btnThisWeek.Text = "今週(&C)"
+		Me.btnThisWeek.Text = "今週(&T)"
 		Me.btnThisWeek.UseVisualStyleBackColor = True
 		'
 		'cboYYYY

@@ -40,7 +40,7 @@ Public Class frmDaysSelect
 
     ''' <summary>
     ''' Returns datTarget plus a day offset from Weekday (1 = Sunday .. 7 = Saturday): a Sunday adds
-    ''' 6 - 1 = 5 days, a Wednesday adds 6 - 4 + 7 = 9 days.
+    ''' 7 - 1 = 6 days, a Wednesday adds 7 - 4 = 3 days, a Saturday adds none.
     ''' </summary>
     Private Function GetNextWeekEnd(ByVal datTarget As Date) As Date
         Dim DayOfWeek As Long
@@ -52,9 +52,9 @@ Public Class frmDaysSelect
         DayOfWeek = Weekday(DateOfNText, vbSunday)
         Select Case DayOfWeek
             Case 1
-                DiffDays = 6 - DayOfWeek '土曜日課
+                DiffDays = 7 - DayOfWeek '土曜日課
             Case Else
-                DiffDays = 6 - DayOfWeek + 7 '土曜日課
+                DiffDays = 7 - DayOfWeek '土曜日課
         End Select
         Return datTarget.AddDays(DiffDays)
 
@@ -177,9 +177,10 @@ Public Class frmDaysSelect
             If cboYYYY.Items.Count = 0 Then
                 sYear = Now.ToString("yyyy")
                 ' Setting SelectedIndex raises SelectedIndexChanged, which runs ShowList again
-                ' before this call carries on.
+                ' and loads _YS there, so this call stops here.
                 cboYYYY.Items.Add(sYear & "年")
                 cboYYYY.SelectedIndex = 0
+                Exit Sub
             End If
         Else
             ' Items are "YYYY年", so the first four characters are the year.

@@ -668,6 +668,7 @@ Partial Public Class frmMain
                     ' CorCaptionArrs must have no more entries than aYSs, which sets ColumnCount.
                     For c = 0 To cDSch.CorCaptionArrs.Count - 1
                         .Columns(c).HeaderText = cDSch.CorCaptionArrs(c)
+                        .Columns(c).SortMode = DataGridViewColumnSortMode.NotSortable
                     Next
 
                     ' The grid is fixed at 12 rows. A RaceNo outside 1..12 throws in the loop

@@ -473,6 +473,7 @@ Partial Public Class frmMain
             ' room before it wraps or clips the caption.
             Dim crRect As New RectangleF(e.Bounds.X, e.Bounds.Y, e.Bounds.Width + 10, e.Bounds.Height)
             e.Graphics.DrawString(Text, e.Font, brushFont, crRect, stf)
+            stf.Dispose()
         Catch ex As Exception
         End Try
     End Sub
@@ -630,6 +631,8 @@ Partial Public Class frmMain
             If arrSCH.Count > 0 Then ShowDayTab(arrSCH)
             Return False
         Catch ex As Exception
+            MessageBox.Show("今週の開催ｽｹｼﾞｭｰﾙの表示に失敗しました。" & vbCrLf & ex.Message, "今週の開催", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            LogOut("○ShowDaysThisWeek", ex.Message)
             Return True
         Finally
             barHelp.Text = Nothing
@@ -641,12 +644,12 @@ Partial Public Class frmMain
     Private Function SetYS() As ArrayList
         Dim strFiltered As String
         Dim csvYS As JV_YS
-        Dim sYear As String = Now.ToString("yyyy")
+        Dim sYear As String = GetNextSCH(Today).ToString("yyyy")
         Dim arrScanYS As New ArrayList
 
         Try
-            ' Only the current year's folder is scanned. A missing folder throws, shows the dialog
-            ' and returns an empty list.
+            ' Only the folder of the year of the next race day (GetNextSCH) is scanned. A missing
+            ' folder throws, shows the dialog and returns an empty list.
             Dim aFile As String() = Directory.GetFiles(Path.Combine(modGlobal.cAppConfig.YSDir, sYear))
             '開催場の列(DaySchedule.GetCol)と同じ場ｺｰﾄﾞ順にする
             Array.Sort(aFile)

@@ -115,9 +115,9 @@ Module modGlobal
     'メソッド
     Public Function byte2str(ByRef by As Byte(), ByRef start As Integer, ByRef length As Integer) As String
         ' start is 1-based. The result is "" when length is zero or less, or when UBound(by) is
-        ' not greater than start + length - 2, the 0-based index of the field's last byte.
+        ' less than start + length - 2, the 0-based index of the field's last byte.
         ' Example: start 5, length 3 copies by(4) to by(6).
-        If length > 0 And UBound(by) > start + length - 2 Then
+        If length > 0 And UBound(by) >= start + length - 2 Then
 
             Dim bRet(length - 1) As Byte
             For i As Integer = 0 To length - 1

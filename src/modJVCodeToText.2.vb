@@ -180,8 +180,8 @@ Partial Module modJVCodeToText
             RaceTit = RaceTit & "    " & pstr
 
             GradeCap = GetGradeCaption(.Grade)
-            If GradeCap = vbNullString Then
-                RaceTit &= ""
+            If GradeCap <> vbNullString Then
+                RaceTit &= " " & GradeCap
             End If
         End With
 

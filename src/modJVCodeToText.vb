@@ -130,7 +130,7 @@ Partial Module modJVCodeToText
     '条件（簡単）
     Public Function GetJyokenSimple(ByVal cRA As JV_RA) As String
         Dim lCnt As Long
-        Dim Buff, W As String
+        Dim Buff As String = "", W As String
         With cRA
             ' A graded race shows its 10-character short name narrowed to half-width; otherwise
             ' the first class code found is used.

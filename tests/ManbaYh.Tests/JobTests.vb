@@ -61,6 +61,8 @@ Public Class JobTests
                      f.tabDays.TabPages.Cast(Of TabPage).Select(Function(p) p.Text).ToArray())
         Assert.Equal({"5回中山5日目", "5回阪神5日目"}, grid.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText).ToArray())
         Assert.StartsWith(" 4R 葉牡丹賞", CStr(grid.Item(0, 3).Value))
+        ' 重賞はﾚｰｽ名の後にｸﾞﾚｰﾄﾞが付く
+        Assert.EndsWith(" G3", CStr(grid.Item(0, 4).Value))
         Assert.Contains("３歳未勝利", CStr(grid.Item(1, 0).Value))
         Finish(f)
     End Sub
@@ -212,6 +214,13 @@ Public Class JobTests
         Assert.Equal(f.Spliter.Panel1MinSize, f.Spliter.SplitterDistance)
         f.tabDays.SelectedIndex = 1
         Assert.Equal(shownAt, f.Spliter.SplitterDistance)
+        ' 設定DontHideTabShowDaysがあればﾚｰｽを開いても隠れない
+        WriteSettings()
+        File.WriteAllText(SettingsFile, File.ReadAllText(SettingsFile).Replace("</Settings>", "<DontHideTabShowDays>true</DontHideTabShowDays></Settings>"))
+        cAppConfig.ReadSettings()
+        DoubleClickCell(GridOf(f.tabDays.SelectedTab), 0, 1)
+        Assert.Equal(2, f.tabRaces.TabCount)
+        Assert.Equal(shownAt, f.Spliter.SplitterDistance)
         Finish(f)
     End Sub
 
@@ -228,13 +237,18 @@ Public Class JobTests
         ans.Run(Sub() f.btnReget.PerformClick())
         Assert.False(File.Exists(raFile))
 
+        ' 月数をｺﾝﾎﾞで選ぶと、その月数前から取得する
+        Dim datFrom As Date
         ans = New Answerer(Function(dlg)
                                If Not TypeOf dlg Is frmDayRange Then Return False
+                               CType(dlg, frmDayRange).cboMonthes.SelectedIndex = 1
                                CType(dlg, frmDayRange).btnOK.PerformClick()
+                               datFrom = CType(dlg, frmDayRange).DatFrom
                                Return True
                            End Function)
         ans.Run(Sub() f.btnReget.PerformClick())
         Pump(Function() f.Enabled, ans)
+        Assert.Equal(Today.AddMonths(-6), datFrom)
         Assert.True(File.Exists(raFile))
         Finish(f)
     End Sub

@@ -25,6 +25,8 @@ Public Class RuleTests
         Assert.Equal("東京", byte2str(b, 9, 4))
         ' 末尾を越える指定は空文字
         Assert.Equal("", byte2str(b, 20, 5))
+        ' ﾊﾞｯﾌｧの最後のﾊﾞｲﾄで終わる欄は読める
+        Assert.Equal("X", byte2str(b, 21, 1))
         Assert.Equal(123, byte2long(b, 4, 4))
         ' 数値でない欄は0
         Assert.Equal(0, byte2long(b, 1, 2))
@@ -54,6 +56,8 @@ Public Class RuleTests
         Assert.Equal(ChakuKa.Senko, CType(se.kyaku, ChakuKa))
         Assert.Equal("ハヤテガール", se.other_name(1))
         Assert.Equal("SE2026120506050101012023100001", se.FileName)
+        ' 着差(既定ﾌﾟﾛﾊﾟﾃｨ)は文字の欄で、1着馬などは空
+        Assert.Equal("", se(1))
 
         Dim ys As New JV_YS(Sample("YSCH", "YS7202612142026121906"))
         Assert.Equal("06", ys.Info.Cor)
@@ -61,6 +65,17 @@ Public Class RuleTests
         Assert.Equal("G3", GetGradeCaption(ys(0).grade))
         Assert.Equal("", ys(1).szTitle)
         Assert.Equal("YS20261219060505", ys.FileName)
+    End Sub
+
+    <Fact>
+    Public Sub JyokenSimple_IsSixCharactersWithOrWithoutClass()
+        Dim b() As Byte = SJIS.GetBytes(Sample("RACE", "RA7202612142026120506050101"))
+        Assert.Equal("未勝利   ", GetJyokenSimple(New JV_RA(SJIS.GetString(b))))
+        ' 条件ｺｰﾄﾞ(623～637ﾊﾞｲﾄ目)がすべて空でも6文字
+        For i As Integer = 622 To 636
+            b(i) = AscW("0"c)
+        Next
+        Assert.Equal("      ", GetJyokenSimple(New JV_RA(SJIS.GetString(b))))
     End Sub
 
     <Fact>
