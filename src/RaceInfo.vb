@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class RaceInfo
 
-#Region " ﾌﾟﾛﾊﾟﾃｨ "
+#Region " ﾌｨｰﾙﾄﾞ "
 
     Private _RA As JV_RA
     Private _SEs As ArrayList

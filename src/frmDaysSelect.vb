@@ -64,7 +64,7 @@ Public Class frmDaysSelect
     '今日のレース一覧（取消、中止除く）
     Public Sub ShowList()
         Dim r As Long
-        Dim DayOfWeek As Integer
+        Dim i As Integer
         Dim DayScheduleWork As DaySchedule
         Dim YS As JV_YS
         Dim DateOfText As String
@@ -91,8 +91,8 @@ Public Class frmDaysSelect
                 .RowCount = 1
                 .RowHeadersVisible = False
                 .SelectionMode = DataGridViewSelectionMode.FullRowSelect
-                For DayOfWeek = 0 To .ColumnCount - 1
-                    .Columns.Item(DayOfWeek).SortMode = DataGridViewColumnSortMode.NotSortable
+                For i = 0 To .ColumnCount - 1
+                    .Columns.Item(i).SortMode = DataGridViewColumnSortMode.NotSortable
                 Next
                 .AllowUserToResizeColumns = False
                 .AllowUserToResizeRows = False
@@ -121,16 +121,16 @@ Public Class frmDaysSelect
                         End If
                     End If
 
-                    DayOfWeek = r
-                    .RowCount = DayOfWeek + 1
-                    .Rows(DayOfWeek).Height = 25
+                    i = r
+                    .RowCount = i + 1
+                    .Rows(i).Height = 25
                     'Column0
                     DateOfText = Nothing
                     ' For 5 March: "年03月05日(火)" becomes " 3月 5日(火)"; the last Replace removes the
                     ' 年 left in October to December. The weekday name follows the current culture.
                     DateOfText = DayScheduleWork.YMD.ToString("年MM月dd日(ddd)").Replace("年0", " ").Replace("月0", "月 ").Replace("年", Nothing)
 
-                    .Item(0, DayOfWeek).Value = DateOfText
+                    .Item(0, i).Value = DateOfText
 
                     cell_style = New DataGridViewCellStyle()
                     Select Case Weekday(DayScheduleWork.YMD, vbSunday)
@@ -142,14 +142,14 @@ Public Class frmDaysSelect
                             cell_style.ForeColor = Color.Black
                     End Select
 
-                    .Rows(DayOfWeek).Cells(0).Style = cell_style
+                    .Rows(i).Cells(0).Style = cell_style
 
                     'Column1
                     DateOfText = DayScheduleWork.CorCaption(False)
-                    .Item(1, DayOfWeek).Value = DateOfText
+                    .Item(1, i).Value = DateOfText
                     'Column2
                     DateOfText = DayScheduleWork.GRDCaption()
-                    .Item(2, DayOfWeek).Value = DateOfText
+                    .Item(2, i).Value = DateOfText
 
                 Next
                 RowThisWeek = SelectedRowNTS

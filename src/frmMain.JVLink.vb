@@ -215,12 +215,12 @@ Partial Public Class frmMain
 
             If rtn < 0 Then
                 If rtn = -301 Or rtn = -302 Or rtn = -303 Then
-                    Call modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOepn)
+                    Call modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOpen)
                     Call JVClose("JVLinkInitLoading rtn = -301 Or rtn = -302 Or rtn = -303 ")
                     Return True
                 End If
 
-                Call modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOepn)
+                Call modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOpen)
 
                 Call JVClose("JVLinkInitLoading rtn = " & rtn)
                 RaiseEvent EndJVGetting()
@@ -343,7 +343,7 @@ Partial Public Class frmMain
             DLFinished = False
 
             If rtn < 0 Then
-                modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOepn)
+                modJVErr.ShowJVErr(rtn, modJVErr.CallFunction.FromJVOpen)
 
                 Call JVClose("JVLinkInitLoadingCov rtn=" & rtn)
                 RaiseEvent EndJVGetting()

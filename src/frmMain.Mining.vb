@@ -16,7 +16,7 @@ Partial Public Class frmMain
 
     Private Enum GettingMode As Integer
 
-        LoadNomal
+        LoadNormal
         LoadCoV
         LoadRTFirstDay0B12
         LoadRTFirstDay0B13
@@ -60,12 +60,12 @@ Partial Public Class frmMain
         Me.Enabled = False
 
         '次の土曜日
-        Dim datSarturday As DateTime = modGlobal.GetNextSCH(Today)
+        Dim datSaturday As DateTime = modGlobal.GetNextSCH(Today)
         ' Sunday is taken as the day after the date GetNextSCH returns for today.
         Dim datSunday As DateTime = modGlobal.GetNextSCH(Today).AddDays(1)
 
         '次週の日付のタブを開く
-        MiningWeek(datSarturday, datSunday)
+        MiningWeek(datSaturday, datSunday)
 
         '表示設定変更
         Me.Cursor = Cursors.Default
@@ -73,7 +73,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub MiningWeek(ByVal datSarturday As DateTime, ByVal datSunday As DateTime)
+    Private Sub MiningWeek(ByVal datSaturday As DateTime, ByVal datSunday As DateTime)
 
         LogOut("○今週開催のﾏｲﾆﾝｸﾞ予想上位取得", Nothing)
 
@@ -81,8 +81,8 @@ Partial Public Class frmMain
         tabRaces.TabPages.Clear()
 
         ' The day and race tabs are already cleared, so leaving here keeps both empty.
-        Dim blnHidedGetCountry As Boolean = ShowDaysThisWeek()
-        If blnHidedGetCountry Then Exit Sub
+        Dim blnFailedThisWeek As Boolean = ShowDaysThisWeek()
+        If blnFailedThisWeek Then Exit Sub
         Me.Refresh()
 
         Dim udtDay As New DaySchedule
@@ -100,7 +100,7 @@ Partial Public Class frmMain
 
             ' Only days equal to this Saturday or Sunday are kept, so at most those two dates
             ' reach the forecast load.
-            If udtDay.YMD = datSarturday Or udtDay.YMD = datSunday Then arrDS.Add(udtDay)
+            If udtDay.YMD = datSaturday Or udtDay.YMD = datSunday Then arrDS.Add(udtDay)
         Next lngCnt
         If arrDS.Count < 1 Then
             MessageBox.Show("開催ｽｹｼﾞｭｰﾙ情報がありません。", "ﾏｲﾆﾝｸﾞ予想表示できません", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -692,7 +692,7 @@ Partial Public Class frmMain
         If rbtnMining.Checked = True Then SortKeyChange(SortMode.SortMining)
     End Sub
 
-    Private Sub grdRace_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabRace.Click
+    Private Sub tabRace_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabRace.Click
 
     End Sub
 

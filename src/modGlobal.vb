@@ -438,27 +438,25 @@ Module modGlobal
                 sRet = "⑧"
             Case CStr(9)
                 sRet = "⑨"
-            ' These Case values reuse column constants that currently equal 10, 11, 12 and 14 to
-            ' 19. Renumbering those columns changes which horse numbers get a circled digit.
-            Case CStr(COL_SKILL)
+            Case CStr(10)
                 sRet = "⑩"
-            Case CStr(COL_SKILL_UPDOWN)
+            Case CStr(11)
                 sRet = "⑪"
-            Case CStr(COL_SKILL_COMMENT)
+            Case CStr(12)
                 sRet = "⑫"
             Case CStr(13)
                 sRet = "⑬"
-            Case CStr(COL_CALC_B_PRE)
+            Case CStr(14)
                 sRet = "⑭"
-            Case CStr(COL_CALC_C_PRE)
+            Case CStr(15)
                 sRet = "⑮"
-            Case CStr(COL_CALC_D_PRE)
+            Case CStr(16)
                 sRet = "⑯"
-            Case CStr(COL_CALC_E_PRE)
+            Case CStr(17)
                 sRet = "⑰"
-            Case CStr(COL_CALC_F_PRE)
+            Case CStr(18)
                 sRet = "⑱"
-            Case CStr(COL_CALC_G_PRE)
+            Case CStr(19)
                 sRet = "⑲"
             Case CStr(20)
                 sRet = "⑳"

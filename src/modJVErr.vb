@@ -6,7 +6,7 @@ Friend Module modJVErr
         ''' <summary>
         ''' Values run from 0 in declaration order, so inserting a member shifts every later value.
         ''' </summary>
-        FromJVOepn = 0
+        FromJVOpen = 0
         FromJVRTOpen
         FromJVStatus
         FromJVRead
@@ -33,7 +33,7 @@ Friend Module modJVErr
             ' The same number can mean different things per function, so the caller's CallFrom
             ' picks which table applies.
             Select Case CallFrom '各関数でのエラーコード
-                Case CallFunction.FromJVOepn, CallFunction.FromJVRTOpen
+                Case CallFunction.FromJVOpen, CallFunction.FromJVRTOpen
                     Select Case rtnCode
                         Case -1
                             errMsg = "該当ﾃﾞｰﾀがありません。"

@@ -143,14 +143,14 @@ Public Class RuleTests
 
     <Fact>
     Public Sub ShowJVErr_ThrowsFatalCodesAndReturnsOthers()
-        Dim ex As JVLinkException = Assert.Throws(Of JVLinkException)(Function() ShowJVErr(-303, CallFunction.FromJVOepn))
+        Dim ex As JVLinkException = Assert.Throws(Of JVLinkException)(Function() ShowJVErr(-303, CallFunction.FromJVOpen))
         Assert.Equal("-303：JRA-VAN Datalab.ｻｰﾋﾞｽｷｰが設定されていません。", ex.Message)
         Assert.Equal("-1：該当ﾃﾞｰﾀがありません。", ShowJVErr(-1, CallFunction.FromJVRTOpen))
         Assert.Equal("-3：ﾌｧｲﾙﾀﾞｳﾝﾛｰﾄﾞ中。", ShowJVErr(-3, CallFunction.FromJVGets))
         ' JVStatusの負の値と、ｺｰﾄﾞ表のないJVCloseは原因不明の致命的ｴﾗｰ
         Assert.Equal("-1：原因不明のｴﾗｰが発生しました。", Assert.Throws(Of JVLinkException)(Function() ShowJVErr(-1, CallFunction.FromJVStatus)).Message)
         Assert.Throws(Of JVLinkException)(Function() ShowJVErr(-1, CallFunction.FromJVClose))
-        Assert.Null(ShowJVErr(0, CallFunction.FromJVOepn))
+        Assert.Null(ShowJVErr(0, CallFunction.FromJVOpen))
     End Sub
 
     <Fact>
