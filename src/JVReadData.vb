@@ -67,12 +67,7 @@ Public Class JVReadData
         ' Each record is written into the folder returned by CheckRaceDir for its Info.
         For Each JV As JV_HR In _HR
             Dim sWopen As System.IO.StreamWriter
-            Dim sDir, sFile, sFilePath, sDateStr As String
-
-            Dim rCom As JVData.RECORD_COMMON
-
-            rCom = JV.Info
-            sDateStr = rCom.mDate.ToString("yyyyMMdd")
+            Dim sDir, sFile, sFilePath As String
 
             sDir = CheckRaceDir(JV.Info)
             If System.IO.Directory.Exists(sDir) = False Then
@@ -125,12 +120,7 @@ Public Class JVReadData
     Private Sub SaveSE(ByVal barProg As ToolStripProgressBar, ByVal barLabel As ToolStripLabel, ByVal IsCOV As Boolean)
         For Each JV As JV_SE In _SE
             Dim sWopen As System.IO.StreamWriter
-            Dim sDir, sFile, sFilePath, sDateStr As String
-
-            Dim rCom As JVData.RECORD_COMMON
-
-            rCom = JV.Info
-            sDateStr = rCom.mDate.ToString("yyyyMMdd")
+            Dim sDir, sFile, sFilePath As String
 
             sDir = CheckRaceDir(JV.Info)
             If System.IO.Directory.Exists(sDir) = False Then
@@ -199,12 +189,7 @@ Public Class JVReadData
     Private Sub SaveRA(ByVal barProg As ToolStripProgressBar, ByVal barLabel As ToolStripLabel, ByVal IsCOV As Boolean)
         For Each JV As JV_RA In _RA
             Dim sWopen As System.IO.StreamWriter
-            Dim sDir, sFile, sFilePath, sDateStr As String
-
-            Dim rCom As JVData.RECORD_COMMON
-
-            rCom = JV.Info
-            sDateStr = rCom.mDate.ToString("yyyyMMdd")
+            Dim sDir, sFile, sFilePath As String
 
             sDir = CheckRaceDir(JV.Info)
             If System.IO.Directory.Exists(sDir) = False Then
@@ -293,12 +278,7 @@ Public Class JVReadData
     Private Sub SaveDM(ByVal barProg As ToolStripProgressBar, ByVal barLabel As ToolStripLabel, ByVal IsCOV As Boolean)
         For Each JV As JV_DM In _DM
             Dim sWopen As System.IO.StreamWriter
-            Dim sDir, sFile, sFilePath, sDateStr As String
-
-            Dim rCom As JVData.RECORD_COMMON
-
-            rCom = JV.Info
-            sDateStr = rCom.mDate.ToString("yyyyMMdd")
+            Dim sDir, sFile, sFilePath As String
 
             sDir = CheckRaceDir(JV.Info)
             If System.IO.Directory.Exists(sDir) = False Then

@@ -67,7 +67,6 @@ Public Class RaceInfo
             Return Me._SEs
         End Get
         Set(ByVal Value As ArrayList)
-            Me._SEs = New ArrayList
             Me._SEs = Value
         End Set
     End Property
@@ -122,7 +121,6 @@ Public Class RaceInfo
     End Sub
 
     Public Sub New(ByVal cJV_RA As JV_RA, ByVal arrJV_SEs As ArrayList)
-        Me._SEs = New ArrayList
         Me._RA = cJV_RA
         Me._SEs = arrJV_SEs
     End Sub
@@ -139,8 +137,8 @@ Public Class RaceInfo
 
         ' Fills one row per runner: draw, number, name block, predicted and final place,
         ' ratings with comment, and one text column per earlier race.
-        Dim csHorse As New DataGridViewCellStyle
-        Dim cs_ As New DataGridViewCellStyle
+        Dim csHorse As DataGridViewCellStyle
+        Dim cs_ As DataGridViewCellStyle
         Dim cSE As JV_SE
         Dim cRA As JV_RA
         Dim ci As Integer, cj As Integer, ck As Integer, cl As Integer
@@ -454,7 +452,6 @@ Public Class RaceInfo
                         Me._grdInfo.Item(7, cj).Value = IIf(cSE.mTime = 0, Nothing, cSE.mTime.ToString("0m00s0"))
 
                         '前走情報ﾃﾞｰﾀ
-                        arrPres = New ArrayList
                         arrPres = Me.GetSEIndexes(cSE.Blood_ID)
 
                         LogOut("SEﾃﾞｰﾀ取得 BloodID=" & cSE.Blood_ID & " " & cSE.szName & " arrSEs.Count=" & arrPres.Count)
@@ -920,8 +917,6 @@ Public Class RaceInfo
     ''' </summary>
     Private Function GetDetail(ByVal cSEPre As JV_SE, ByRef cRAPre As JV_RA) As String
 
-        cRAPre = New JV_RA
-
         cRAPre = GetRA(cSEPre.Info)
 
         Dim areaStr As String
@@ -1109,7 +1104,6 @@ Public Class RaceInfo
 
         Me._SEs.Sort()
 
-        arrSEs = New ArrayList
         ' The loop walks a sorted clone, so it sees only the real entries in order while
         ' placeholders are appended to _SEs.
         arrSEs = _SEs.Clone

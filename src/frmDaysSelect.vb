@@ -45,11 +45,9 @@ Public Class frmDaysSelect
     Private Function GetNextWeekEnd(ByVal datTarget As Date) As Date
         Dim DayOfWeek As Long
         Dim DiffDays As Long
-        Dim DateOfNText As Date
 
-        DateOfNText = datTarget
         'DayOfWeek = 次の土曜日まで
-        DayOfWeek = Weekday(DateOfNText, vbSunday)
+        DayOfWeek = Weekday(datTarget, vbSunday)
         Select Case DayOfWeek
             Case 1
                 DiffDays = 7 - DayOfWeek '土曜日課
@@ -70,7 +68,7 @@ Public Class frmDaysSelect
         Dim DateOfText As String
         Dim datNext As Date
         Dim SelectedRowNTS As Long
-        Dim cell_style As DataGridViewCellStyle = New DataGridViewCellStyle()
+        Dim cell_style As DataGridViewCellStyle
 
         Me.Cursor = Cursors.WaitCursor
         LogOut("RAPINFO ShowList grdDays.Visible=" & grdDays.Visible)

@@ -85,11 +85,10 @@ Partial Public Class frmMain
         If blnFailedThisWeek Then Exit Sub
         Me.Refresh()
 
-        Dim udtDay As New DaySchedule
+        Dim udtDay As DaySchedule
         ' The schedule is built only while aDaySCH is empty. Later calls reuse the loaded days.
         If aDaySCH.Count < 1 Then
-            Dim arrYS As New ArrayList
-            arrYS = SetYS()
+            Dim arrYS As ArrayList = SetYS()
             YStoDaySchedule(arrYS)
         End If
 
@@ -132,7 +131,6 @@ Partial Public Class frmMain
 
                 'arrDSの日付のマイニング全件取得
                 udtDay = CType(arrDS(lngCnt), DaySchedule)
-                arrDM = New ArrayList
                 arrDM = GetDMs(udtDay)
 
                 For lngDM As Long = 0 To arrDM.Count - 1

@@ -79,45 +79,43 @@ Partial Public Class frmMain
         Next
         If grdSort Is Nothing Then Exit Sub
 
-        Dim grdS As scrGrid = grdSort
         Try
-            Dim plngArg As Integer
-            Dim plngOrder As Long
+            Dim iSortCol As Integer
+            Dim SortOrder As ListSortDirection
             'asc(0) or desc(1)
             Select Case SortKey
                 Case SortMode.SortDefault
-                    plngArg = 2
-                    plngOrder = ListSortDirection.Ascending
+                    iSortCol = 2
+                    SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortMining
-                    plngArg = 4
-                    plngOrder = ListSortDirection.Ascending
+                    iSortCol = 4
+                    SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortNo
-                    plngArg = 6
-                    plngOrder = ListSortDirection.Ascending
+                    iSortCol = 6
+                    SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortSkill
-                    plngArg = 10
-                    plngOrder = ListSortDirection.Descending
+                    iSortCol = 10
+                    SortOrder = ListSortDirection.Descending
                 Case Else
-                    plngArg = 10
-                    plngOrder = ListSortDirection.Descending
+                    iSortCol = 10
+                    SortOrder = ListSortDirection.Descending
             End Select
 
-            grdS.SuspendLayout()
+            grdSort.SuspendLayout()
 
             ' Automatic mode also lets the header show the sort glyph and re-sort on later header
             ' clicks.
-            grdS.Columns(plngArg).SortMode = DataGridViewColumnSortMode.Automatic
-            grdS.Sort(grdS.Columns(plngArg), CType(plngOrder, ListSortDirection))
+            grdSort.Columns(iSortCol).SortMode = DataGridViewColumnSortMode.Automatic
+            grdSort.Sort(grdSort.Columns(iSortCol), SortOrder)
 
-            grdS.ResumeLayout()
+            grdSort.ResumeLayout()
 
         Catch ex As Exception
             LogOut("○ﾚｰｽ情報のソートに失敗しました。ex.Message=" & ex.Message, Nothing)
         Finally
             'グリッド解放
-            grdS.ResumeLayout()
+            grdSort.ResumeLayout()
         End Try
-        grdS = Nothing
 
         'Tagに設定されているRaceInfoの並び順を更新
         Dim CurRaceinfo As RaceInfo = CType(grdSort.Tag, RaceInfo)
@@ -173,9 +171,7 @@ Partial Public Class frmMain
         '表示情報取得
         Dim dm As JV_DM = GetDM(cJV_RA.Info.mDate, sCor, sRaceNo)
         Dim hr As JV_HR = GetHR(cJV_RA.Info.mDate, sCor, sRaceNo)
-        Dim arrSEsBefore As New ArrayList
-
-        arrSEsBefore = GetSEs(cJV_RA.Info.mDate, sCor, sRaceNo)
+        Dim arrSEsBefore As ArrayList = GetSEs(cJV_RA.Info.mDate, sCor, sRaceNo)
 
         '過去レースのIDをユニークにする処理
         arrSEsBefore.Sort()
@@ -199,7 +195,6 @@ Partial Public Class frmMain
         '前提レース情報を表示する場合　レース出走馬がいないとき　グリッドを生成しない
         '前走馬が物故やなんかで取り消されていた場合に該当
 
-        arrSEsBefore = New ArrayList
         arrSEsBefore = arrSEs
         ' With no runners this returns False, the same as success, without adding a tab.
         If arrSEsBefore.Count = 0 Then Exit Function
@@ -232,7 +227,7 @@ Partial Public Class frmMain
             Me.SuspendLayout()
             '2.create
             CType(grdInfo, ISupportInitialize).BeginInit()
-            tabInfo.Controls.Add(CType(grdInfo, Control))
+            tabInfo.Controls.Add(grdInfo)
             CType(grdInfo, ISupportInitialize).EndInit()
             Me.ResumeLayout(False)
 
@@ -609,13 +604,12 @@ Partial Public Class frmMain
             ' D, the schedules for D and D+1 are picked.
             Dim dtToDay As Date = GetNextSCH(Today)
             Dim dtNextDay As Date = GetNextSCH(Today).AddDays(1)
-            Dim cDayFound As New DaySchedule
+            Dim cDayFound As DaySchedule
             Dim arrYSs As ArrayList
 
             ' YS files are read only while aDaySCH is empty, so later calls reuse the loaded
             ' schedule.
             If aDaySCH.Count < 1 Then
-                arrYSs = New ArrayList
                 arrYSs = SetYS()
                 YStoDaySchedule(arrYSs)
             End If

@@ -204,7 +204,7 @@ Module modGlobal
     Public Sub LogOut(ByVal sMSG As String, Optional ByVal ExceptionMsg As String = Nothing)
         Try
             Dim retStr As String = Nothing
-            retStr &= CStr(Now.ToShortDateString()) & " " & CStr(Now.ToLongTimeString())
+            retStr &= Now.ToShortDateString() & " " & Now.ToLongTimeString()
 
             ' Lines not starting with "○" are indented two spaces, so "○" entries stand out in the
             ' log.

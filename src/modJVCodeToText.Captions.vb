@@ -10,9 +10,9 @@ Partial Module modJVCodeToText
         Dim strWeather As String
         Dim strBaba As String
 
-        ' Truck is compared as an Integer. Under Option Strict Off the string case labels are
-        ' converted to numbers.
-        Select Case CType(RA.Truck, Integer)
+        ' Truck is an Integer. Under Option Strict Off the string case labels are converted to
+        ' numbers.
+        Select Case RA.Truck
             Case "10"   ' 芝・直
                 strCource = "芝・直"
                 ' tbaba selects the going slot in RA.baba: 1 for turf, 2 for dirt and sand. Codes
@@ -137,7 +137,6 @@ Partial Module modJVCodeToText
         Dim RaceTit As String
         Dim TotalStr As String
         Dim JyokenStr As String
-        Dim d As JVData.RECORD_COMMON
         Dim dis As String
 
         With RA
@@ -170,8 +169,7 @@ Partial Module modJVCodeToText
             End If
 
 
-            d = .Info
-            RaceTit = d.RaceNo.ToString
+            RaceTit = .Info.RaceNo.ToString
             ' The race number is padded to two characters, so 3 becomes " 3R ".
             RaceTit = RaceTit.PadLeft(2) & "R "
 
@@ -255,7 +253,6 @@ Partial Module modJVCodeToText
     Public Function GetHRCaptionTan(ByVal HR As JV_HR) As String
 
         Dim tansho As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -267,18 +264,16 @@ Partial Module modJVCodeToText
             tansho = tansho & " " & .Tan(1).pay.ToString("#,#") & "円 "
             tansho &= CStr(.Tan(1).ninki) & "人気 "
 
-            temp = .Tan(2)
             ' uno1 is numeric, so any non-zero horse number counts as True.
-            If temp.uno1 Then
+            If .Tan(2).uno1 Then
                 tansho = tansho & GetUmaNo(CStr(.Tan(2).uno1))
-                tansho = tansho & " " & temp.pay.ToString("#,#") & "円 "
+                tansho = tansho & " " & .Tan(2).pay.ToString("#,#") & "円 "
                 fDooutyaku = True
             End If
 
-            temp = .Tan(3)
-            If temp.uno1 Then
+            If .Tan(3).uno1 Then
                 tansho = tansho & GetUmaNo(CStr(.Tan(3).uno1))
-                tansho = tansho & " " & temp.pay.ToString("#,#") & "円 "
+                tansho = tansho & " " & .Tan(3).pay.ToString("#,#") & "円 "
                 fDooutyaku = True
             End If
 
@@ -286,8 +281,7 @@ Partial Module modJVCodeToText
 
             ' The empty check runs last. When slot 1 has no horse, the whole caption becomes
             ' Nothing.
-            temp = .Tan(1)
-            If temp.uno1 = 0 Then
+            If .Tan(1).uno1 = 0 Then
                 tansho = Nothing
             End If
         End With
@@ -302,7 +296,6 @@ Partial Module modJVCodeToText
     ''' </summary>
     Public Function GetHRCaptionFuku(ByVal HR As JV_HR, ByVal Index As Long) As String
         Dim fuku As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -318,8 +311,7 @@ Partial Module modJVCodeToText
             If fDooutyaku Then fuku = fuku & "同着あり"
 
             ' This returns Nothing whenever slot 1 is empty, whatever Index is.
-            temp = .Fuku(1)
-            If temp.uno1 = 0 Then
+            If .Fuku(1).uno1 = 0 Then
                 fuku = Nothing
             End If
         End With
@@ -334,7 +326,6 @@ Partial Module modJVCodeToText
     ''' </summary>
     Public Function GetHRCaptionWide(ByVal HR As JV_HR, ByVal Index As Long) As String
         Dim wide As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -363,7 +354,6 @@ Partial Module modJVCodeToText
 
     Public Function GetHRCaptionWaku(ByVal HR As JV_HR) As String
         Dim waku As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -372,14 +362,12 @@ Partial Module modJVCodeToText
             waku = waku & " " & .Waku(1).pay.ToString("#,#").PadLeft(9) & "円 " & .Waku(1).ninki.ToString.PadLeft(4) & "人気 "
 
             ' A filled second slot means a dead heat on bracket numbers.
-            temp = .Waku(2)
-            If temp.uno1 Then
+            If .Waku(2).uno1 Then
                 fDooutyaku = True
             End If
             If fDooutyaku Then waku = waku & "同着あり"
 
-            temp = .Waku(1)
-            If temp.uno1 = 0 Then
+            If .Waku(1).uno1 = 0 Then
                 waku = Nothing
             End If
         End With
@@ -390,7 +378,6 @@ Partial Module modJVCodeToText
 
     Public Function GetHRCaptionUma(ByVal HR As JV_HR) As String
         Dim uma As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -399,14 +386,12 @@ Partial Module modJVCodeToText
                 GetUmaNo(CStr(.Uma(1).uno2))
             uma = uma & " " & .Uma(1).pay.ToString("#,#").PadLeft(9) & "円 " & .Uma(1).ninki.ToString.PadLeft(4) & "人気 "
 
-            temp = .Uma(2)
-            If temp.uno1 Then
+            If .Uma(2).uno1 Then
                 fDooutyaku = True
             End If
             If fDooutyaku Then uma = uma & "同着あり"
 
-            temp = .Uma(1)
-            If temp.uno1 = 0 Then
+            If .Uma(1).uno1 = 0 Then
                 uma = Nothing
             End If
         End With
@@ -417,7 +402,6 @@ Partial Module modJVCodeToText
 
     Public Function GetHRCaptionUmatan(ByVal HR As JV_HR) As String
         Dim umatan As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -426,14 +410,12 @@ Partial Module modJVCodeToText
             umatan = umatan & " " & .Umatan(1).pay.ToString("#,#").PadLeft(9) & "円 " & .Umatan(1).ninki.ToString.PadLeft(4) & "人気 "
 
             ' A second filled slot means a dead heat produced another winning order.
-            temp = .Umatan(2)
-            If temp.uno1 Then
+            If .Umatan(2).uno1 Then
                 fDooutyaku = True
             End If
             If fDooutyaku Then umatan = umatan & "同着あり"
 
-            temp = .Umatan(1)
-            If temp.uno1 = 0 Then
+            If .Umatan(1).uno1 = 0 Then
                 umatan = Nothing
             End If
         End With
@@ -444,7 +426,6 @@ Partial Module modJVCodeToText
 
     Public Function GetHRCaptionSanrenpuku(ByVal HR As JV_HR) As String
         Dim sanrenpuku As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -454,14 +435,12 @@ Partial Module modJVCodeToText
             sanrenpuku = sanrenpuku & " " & .Sanrenpuku(1).pay.ToString("#,#").PadLeft(9) & "円 " & .Sanrenpuku(1).ninki.ToString.PadLeft(4) & "人気 "
 
             ' A second filled slot means a dead heat produced another winning trio.
-            temp = .Sanrenpuku(2)
-            If temp.uno1 Then
+            If .Sanrenpuku(2).uno1 Then
                 fDooutyaku = True
             End If
             If fDooutyaku Then sanrenpuku = sanrenpuku & "同着あり"
 
-            temp = .Sanrenpuku(1)
-            If temp.uno1 = 0 Then
+            If .Sanrenpuku(1).uno1 = 0 Then
                 sanrenpuku = Nothing
             End If
         End With
@@ -472,7 +451,6 @@ Partial Module modJVCodeToText
 
     Public Function GetHRCaptionSanrentan(ByVal HR As JV_HR) As String
         Dim sanrentan As String
-        Dim temp As JVData.REPAYMENT_BASE
         Dim fDooutyaku As Boolean
 
         With HR
@@ -482,14 +460,12 @@ Partial Module modJVCodeToText
             sanrentan = sanrentan & " " & .Sanrentan(1).pay.ToString("#,#").PadLeft(9) & "円 " & .Sanrentan(1).ninki.ToString.PadLeft(4) & "人気 "
 
             ' A second filled slot means a dead heat produced another winning order.
-            temp = .Sanrentan(2)
-            If temp.uno1 Then
+            If .Sanrentan(2).uno1 Then
                 fDooutyaku = True
             End If
             If fDooutyaku Then sanrentan = sanrentan & "同着あり"
 
-            temp = .Sanrentan(1)
-            If temp.uno1 = 0 Then
+            If .Sanrentan(1).uno1 = 0 Then
                 sanrentan = Nothing
             End If
         End With
