@@ -172,7 +172,7 @@ Public Class RaceInfo
                 .AllowUserToDeleteRows = False
 
                 '列数をあらかじめ設定
-                .ColumnCount = 51 + ShowRaceCount
+                .ColumnCount = COL_PILLAR + ShowRaceCount
 
                 '馬名の固定
                 .Columns(3).Frozen = True
@@ -193,39 +193,39 @@ Public Class RaceInfo
                 .Columns(2).Width = 25
                 .Columns(3).Width = 200
 
-                .Columns(4).HeaderText = "予想順位"
-                .Columns(5).HeaderText = "予想ﾀｲﾑ"
-                .Columns(6).HeaderText = "確定順位"
-                .Columns(7).HeaderText = "走破ﾀｲﾑ"
+                .Columns(COL_MINING).HeaderText = "予想順位"
+                .Columns(COL_MINING_TIME).HeaderText = "予想ﾀｲﾑ"
+                .Columns(COL_CYAKU).HeaderText = "確定順位"
+                .Columns(COL_CYAKU_TIME).HeaderText = "走破ﾀｲﾑ"
 
-                .Columns(4).Width = 40
-                .Columns(5).Width = 50
-                .Columns(6).Width = 40
-                .Columns(7).Width = 50
+                .Columns(COL_MINING).Width = 40
+                .Columns(COL_MINING_TIME).Width = 50
+                .Columns(COL_CYAKU).Width = 40
+                .Columns(COL_CYAKU_TIME).Width = 50
 
-                .Columns(8).HeaderText = "前回能力"
-                .Columns(9).HeaderText = "ｺﾒﾝﾄ"
-                .Columns(10).HeaderText = "今回能力"
-                .Columns(12).HeaderText = "ｺﾒﾝﾄ"
+                .Columns(COL_SKILL_PRE).HeaderText = "前回能力"
+                .Columns(COL_SKILL_PRE_COMMENT).HeaderText = "ｺﾒﾝﾄ"
+                .Columns(COL_SKILL).HeaderText = "今回能力"
+                .Columns(COL_SKILL_COMMENT).HeaderText = "ｺﾒﾝﾄ"
 
-                .Columns(8).Width = 40
-                .Columns(9).Width = 50
-                .Columns(10).Width = 40
-                .Columns(12).Width = 50
+                .Columns(COL_SKILL_PRE).Width = 40
+                .Columns(COL_SKILL_PRE_COMMENT).Width = 50
+                .Columns(COL_SKILL).Width = 40
+                .Columns(COL_SKILL_COMMENT).Width = 50
 
                 '前走能力査定ｽｷﾙ
-                .Columns(11).HeaderText = "↑↓"
-                .Columns(11).Width = 30
+                .Columns(COL_SKILL_UPDOWN).HeaderText = "↑↓"
+                .Columns(COL_SKILL_UPDOWN).Width = 30
 
                 .Columns(0).Visible = False
 
                 ' Columns 13 to 31 hold the previous rating breakdown and 32 to 50 the current
                 ' one. Of these, only 49 and 50 are visible.
-                For ci = 13 To 50
+                For ci = COL_CALC_START To COL_CALC_END
 
                     .Columns(ci).Width = 20
 
-                    If ci = 49 Or ci = 50 Then
+                    If ci = COL_CALC_R Or ci = COL_CALC_F2 Then
                         .Columns(ci).Visible = True
                     Else
                         .Columns(ci).Visible = False
@@ -233,45 +233,45 @@ Public Class RaceInfo
 
                 Next
 
-                .Columns(32).HeaderText = "A"
-                .Columns(33).HeaderText = "B"
-                .Columns(34).HeaderText = "C"
-                .Columns(35).HeaderText = "D"
-                .Columns(36).HeaderText = "E"
-                .Columns(37).HeaderText = "F"
-                .Columns(38).HeaderText = "G"
-                .Columns(39).HeaderText = "H"
-                .Columns(40).HeaderText = "I"
-                .Columns(41).HeaderText = "J"
-                .Columns(42).HeaderText = "K"
-                .Columns(43).HeaderText = "L"
-                .Columns(44).HeaderText = "M"
-                .Columns(45).HeaderText = "N"
-                .Columns(46).HeaderText = "O"
-                .Columns(47).HeaderText = "P"
-                .Columns(48).HeaderText = "Q"
-                .Columns(49).HeaderText = "R"
-                .Columns(50).HeaderText = "F"
+                .Columns(COL_CALC_A).HeaderText = "A"
+                .Columns(COL_CALC_B).HeaderText = "B"
+                .Columns(COL_CALC_C).HeaderText = "C"
+                .Columns(COL_CALC_D).HeaderText = "D"
+                .Columns(COL_CALC_E).HeaderText = "E"
+                .Columns(COL_CALC_F).HeaderText = "F"
+                .Columns(COL_CALC_G).HeaderText = "G"
+                .Columns(COL_CALC_H).HeaderText = "H"
+                .Columns(COL_CALC_I).HeaderText = "I"
+                .Columns(COL_CALC_J).HeaderText = "J"
+                .Columns(COL_CALC_K).HeaderText = "K"
+                .Columns(COL_CALC_L).HeaderText = "L"
+                .Columns(COL_CALC_M).HeaderText = "M"
+                .Columns(COL_CALC_N).HeaderText = "N"
+                .Columns(COL_CALC_O).HeaderText = "O"
+                .Columns(COL_CALC_P).HeaderText = "P"
+                .Columns(COL_CALC_Q).HeaderText = "Q"
+                .Columns(COL_CALC_R).HeaderText = "R"
+                .Columns(COL_CALC_F2).HeaderText = "F"
 
-                .Columns(13).HeaderText = "A"
-                .Columns(14).HeaderText = "B"
-                .Columns(15).HeaderText = "C"
-                .Columns(16).HeaderText = "D"
-                .Columns(17).HeaderText = "E"
-                .Columns(18).HeaderText = "F"
-                .Columns(19).HeaderText = "G"
-                .Columns(20).HeaderText = "H"
-                .Columns(21).HeaderText = "I"
-                .Columns(22).HeaderText = "J"
-                .Columns(23).HeaderText = "K"
-                .Columns(24).HeaderText = "L"
-                .Columns(25).HeaderText = "M"
-                .Columns(26).HeaderText = "N"
-                .Columns(27).HeaderText = "O"
-                .Columns(28).HeaderText = "P"
-                .Columns(29).HeaderText = "Q"
-                .Columns(30).HeaderText = "R"
-                .Columns(31).HeaderText = "F"
+                .Columns(COL_CALC_A_PRE).HeaderText = "A"
+                .Columns(COL_CALC_B_PRE).HeaderText = "B"
+                .Columns(COL_CALC_C_PRE).HeaderText = "C"
+                .Columns(COL_CALC_D_PRE).HeaderText = "D"
+                .Columns(COL_CALC_E_PRE).HeaderText = "E"
+                .Columns(COL_CALC_F_PRE).HeaderText = "F"
+                .Columns(COL_CALC_G_PRE).HeaderText = "G"
+                .Columns(COL_CALC_H_PRE).HeaderText = "H"
+                .Columns(COL_CALC_I_PRE).HeaderText = "I"
+                .Columns(COL_CALC_J_PRE).HeaderText = "J"
+                .Columns(COL_CALC_K_PRE).HeaderText = "K"
+                .Columns(COL_CALC_L_PRE).HeaderText = "L"
+                .Columns(COL_CALC_M_PRE).HeaderText = "M"
+                .Columns(COL_CALC_N_PRE).HeaderText = "N"
+                .Columns(COL_CALC_O_PRE).HeaderText = "O"
+                .Columns(COL_CALC_P_PRE).HeaderText = "P"
+                .Columns(COL_CALC_Q_PRE).HeaderText = "Q"
+                .Columns(COL_CALC_R_PRE).HeaderText = "R"
+                .Columns(COL_CALC_F2_PRE).HeaderText = "F"
 
                 'ｸﾞﾘｯﾄﾞへの追加(配列に格納してから抜ける)
                 Me.ModSEs()
@@ -423,40 +423,40 @@ Public Class RaceInfo
                         ' The predicted place comes from the SE entry when it is set,
                         ' otherwise from _DM by runner number, the index JV_DM stores it under.
                         If Not cSE.mining_order = 0 Then
-                            Me._grdInfo.Item(4, cj).Value = IIf(cSE.mining_order = 0, Nothing, cSE.mining_order)
-                            Me.FillCellColorB(CLng(cSE.mining_order), 4, cj, cs_)
+                            Me._grdInfo.Item(COL_MINING, cj).Value = IIf(cSE.mining_order = 0, Nothing, cSE.mining_order)
+                            Me.FillCellColorB(CLng(cSE.mining_order), COL_MINING, cj, cs_)
                             ' The numeric format inserts a literal m and s, e.g. 13456 becomes
                             ' "1m34s56".
-                            Me._grdInfo.Item(5, cj).Value = IIf(cSE.mining = 0, Nothing, cSE.mining.ToString("0m00s00"))
+                            Me._grdInfo.Item(COL_MINING_TIME, cj).Value = IIf(cSE.mining = 0, Nothing, cSE.mining.ToString("0m00s00"))
                         Else
                             If Not _DM Is Nothing Then
-                                Me._grdInfo.Item(4, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM.Mining(cSE.UNO))
-                                Me.FillCellColorB(CLng(_DM.Mining(cSE.UNO)), 4, cj, cs_)
-                                Me._grdInfo.Item(5, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM(cSE.UNO).ToString("0m00s00"))
+                                Me._grdInfo.Item(COL_MINING, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM.Mining(cSE.UNO))
+                                Me.FillCellColorB(CLng(_DM.Mining(cSE.UNO)), COL_MINING, cj, cs_)
+                                Me._grdInfo.Item(COL_MINING_TIME, cj).Value = IIf(_DM.Mining(cSE.UNO) = 0, Nothing, _DM(cSE.UNO).ToString("0m00s00"))
                             End If
                         End If
 
-                        .Rows(cj).Cells(4).Style = cs_
+                        .Rows(cj).Cells(COL_MINING).Style = cs_
 
                         cs_ = New DataGridViewCellStyle
                         cs_.Font = New Font("ＭＳ ゴシック", 11)
 
                         '確定着順
-                        Me._grdInfo.Item(6, cj).Value = IIf(cSE.cyaku = 0, Nothing, cSE.cyaku)
-                        Me.FillCellColorB(CLng(cSE.cyaku), 6, cj, cs_)
+                        Me._grdInfo.Item(COL_CYAKU, cj).Value = IIf(cSE.cyaku = 0, Nothing, cSE.cyaku)
+                        Me.FillCellColorB(CLng(cSE.cyaku), COL_CYAKU, cj, cs_)
 
                         cs_.Alignment = DataGridViewContentAlignment.MiddleRight
-                        .Columns(6).DefaultCellStyle = cs_
+                        .Columns(COL_CYAKU).DefaultCellStyle = cs_
 
                         'ﾀｲﾑ
-                        Me._grdInfo.Item(7, cj).Value = IIf(cSE.mTime = 0, Nothing, cSE.mTime.ToString("0m00s0"))
+                        Me._grdInfo.Item(COL_CYAKU_TIME, cj).Value = IIf(cSE.mTime = 0, Nothing, cSE.mTime.ToString("0m00s0"))
 
                         '前走情報ﾃﾞｰﾀ
                         arrPres = Me.GetSEIndexes(cSE.Blood_ID)
 
                         LogOut("SEﾃﾞｰﾀ取得 BloodID=" & cSE.Blood_ID & " " & cSE.szName & " arrSEs.Count=" & arrPres.Count)
 
-                        cl = 51
+                        cl = COL_PILLAR
                         ' The last list entry goes to column 51 (前走), the one before it to 52,
                         ' and so on. The loop stops at the last grid column, so at most
                         ' ShowRaceCount races are shown.
@@ -465,7 +465,7 @@ Public Class RaceInfo
                             Dim areaStr As String = GetDetail(cPreSE, cRA)
                             ' Slot cl - 51 matches text column cl, e.g. column 52 goes to slot
                             ' 1.
-                            arrPreRAs(cj, cl - 51) = cRA             'ｽｷﾙｸﾞﾘｯﾄﾞで詳細取得時に必要
+                            arrPreRAs(cj, cl - COL_PILLAR) = cRA             'ｽｷﾙｸﾞﾘｯﾄﾞで詳細取得時に必要
                             Me.grdInfo.Item(cl, cj).Value = areaStr
 
                             cs_ = New DataGridViewCellStyle
@@ -489,50 +489,50 @@ Public Class RaceInfo
                             If cl > .ColumnCount - 1 Then Exit For
                         Next
 
-                        Me._grdInfo.Item(13, cj).Value = cSE.Skill_Preview.Calc_A.ToString.PadLeft(2)
-                        Me._grdInfo.Item(14, cj).Value = cSE.Skill_Preview.Calc_B.ToString.PadLeft(2)
-                        Me._grdInfo.Item(15, cj).Value = cSE.Skill_Preview.Calc_C.ToString.PadLeft(2)
-                        Me._grdInfo.Item(16, cj).Value = cSE.Skill_Preview.Calc_D.ToString.PadLeft(2)
-                        Me._grdInfo.Item(17, cj).Value = cSE.Skill_Preview.Calc_E.ToString.PadLeft(2)
-                        Me._grdInfo.Item(18, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
-                        Me._grdInfo.Item(19, cj).Value = cSE.Skill_Preview.Calc_G.ToString.PadLeft(2)
-                        Me._grdInfo.Item(20, cj).Value = cSE.Skill_Preview.Calc_H.ToString.PadLeft(2)
-                        Me._grdInfo.Item(21, cj).Value = cSE.Skill_Preview.Calc_I.ToString.PadLeft(2)
-                        Me._grdInfo.Item(22, cj).Value = cSE.Skill_Preview.Calc_J.ToString.PadLeft(2)
-                        Me._grdInfo.Item(23, cj).Value = cSE.Skill_Preview.Calc_K.ToString.PadLeft(2)
-                        Me._grdInfo.Item(24, cj).Value = cSE.Skill_Preview.Calc_L.ToString.PadLeft(2)
-                        Me._grdInfo.Item(25, cj).Value = cSE.Skill_Preview.Calc_M.ToString.PadLeft(2)
-                        Me._grdInfo.Item(26, cj).Value = cSE.Skill_Preview.Calc_N.ToString.PadLeft(2)
-                        Me._grdInfo.Item(27, cj).Value = cSE.Skill_Preview.Calc_O.ToString.PadLeft(2)
-                        Me._grdInfo.Item(28, cj).Value = cSE.Skill_Preview.Calc_P.ToString.PadLeft(2)
-                        Me._grdInfo.Item(29, cj).Value = cSE.Skill_Preview.Calc_Q.ToString.PadLeft(2)
-                        Me._grdInfo.Item(30, cj).Value = cSE.Skill_Preview.Calc_R.ToString.PadLeft(2)
-                        Me._grdInfo.Item(31, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_A_PRE, cj).Value = cSE.Skill_Preview.Calc_A.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_B_PRE, cj).Value = cSE.Skill_Preview.Calc_B.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_C_PRE, cj).Value = cSE.Skill_Preview.Calc_C.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_D_PRE, cj).Value = cSE.Skill_Preview.Calc_D.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_E_PRE, cj).Value = cSE.Skill_Preview.Calc_E.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F_PRE, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_G_PRE, cj).Value = cSE.Skill_Preview.Calc_G.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_H_PRE, cj).Value = cSE.Skill_Preview.Calc_H.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_I_PRE, cj).Value = cSE.Skill_Preview.Calc_I.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_J_PRE, cj).Value = cSE.Skill_Preview.Calc_J.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_K_PRE, cj).Value = cSE.Skill_Preview.Calc_K.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_L_PRE, cj).Value = cSE.Skill_Preview.Calc_L.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_M_PRE, cj).Value = cSE.Skill_Preview.Calc_M.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_N_PRE, cj).Value = cSE.Skill_Preview.Calc_N.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_O_PRE, cj).Value = cSE.Skill_Preview.Calc_O.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_P_PRE, cj).Value = cSE.Skill_Preview.Calc_P.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_Q_PRE, cj).Value = cSE.Skill_Preview.Calc_Q.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_R_PRE, cj).Value = cSE.Skill_Preview.Calc_R.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F2_PRE, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
 
-                        Me._grdInfo.Item(8, cj).Value = cSE.Skill_Preview.a
+                        Me._grdInfo.Item(COL_SKILL_PRE, cj).Value = cSE.Skill_Preview.a
 
-                        Me._grdInfo.Item(32, cj).Value = cSE.Skill_Current.Calc_A.ToString.PadLeft(2)
-                        Me._grdInfo.Item(33, cj).Value = cSE.Skill_Current.Calc_B.ToString.PadLeft(2)
-                        Me._grdInfo.Item(34, cj).Value = cSE.Skill_Current.Calc_C.ToString.PadLeft(2)
-                        Me._grdInfo.Item(35, cj).Value = cSE.Skill_Current.Calc_D.ToString.PadLeft(2)
-                        Me._grdInfo.Item(36, cj).Value = cSE.Skill_Current.Calc_E.ToString.PadLeft(2)
-                        Me._grdInfo.Item(37, cj).Value = cSE.Skill_Current.Calc_F.ToString.PadLeft(2)
-                        Me._grdInfo.Item(38, cj).Value = cSE.Skill_Current.Calc_G.ToString.PadLeft(2)
-                        Me._grdInfo.Item(39, cj).Value = cSE.Skill_Current.Calc_H.ToString.PadLeft(2)
-                        Me._grdInfo.Item(40, cj).Value = cSE.Skill_Current.Calc_I.ToString.PadLeft(2)
-                        Me._grdInfo.Item(41, cj).Value = cSE.Skill_Current.Calc_J.ToString.PadLeft(2)
-                        Me._grdInfo.Item(42, cj).Value = cSE.Skill_Current.Calc_K.ToString.PadLeft(2)
-                        Me._grdInfo.Item(43, cj).Value = cSE.Skill_Current.Calc_L.ToString.PadLeft(2)
-                        Me._grdInfo.Item(44, cj).Value = cSE.Skill_Current.Calc_M.ToString.PadLeft(2)
-                        Me._grdInfo.Item(45, cj).Value = cSE.Skill_Current.Calc_N.ToString.PadLeft(2)
-                        Me._grdInfo.Item(46, cj).Value = cSE.Skill_Current.Calc_O.ToString.PadLeft(2)
-                        Me._grdInfo.Item(47, cj).Value = cSE.Skill_Current.Calc_P.ToString.PadLeft(2)
-                        Me._grdInfo.Item(48, cj).Value = cSE.Skill_Current.Calc_Q.ToString.PadLeft(2)
-                        Me._grdInfo.Item(49, cj).Value = cSE.Skill_Current.Calc_R.ToString.PadLeft(2)
-                        Me._grdInfo.Item(50, cj).Value = cSE.Skill_Current.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_A, cj).Value = cSE.Skill_Current.Calc_A.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_B, cj).Value = cSE.Skill_Current.Calc_B.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_C, cj).Value = cSE.Skill_Current.Calc_C.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_D, cj).Value = cSE.Skill_Current.Calc_D.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_E, cj).Value = cSE.Skill_Current.Calc_E.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F, cj).Value = cSE.Skill_Current.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_G, cj).Value = cSE.Skill_Current.Calc_G.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_H, cj).Value = cSE.Skill_Current.Calc_H.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_I, cj).Value = cSE.Skill_Current.Calc_I.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_J, cj).Value = cSE.Skill_Current.Calc_J.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_K, cj).Value = cSE.Skill_Current.Calc_K.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_L, cj).Value = cSE.Skill_Current.Calc_L.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_M, cj).Value = cSE.Skill_Current.Calc_M.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_N, cj).Value = cSE.Skill_Current.Calc_N.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_O, cj).Value = cSE.Skill_Current.Calc_O.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_P, cj).Value = cSE.Skill_Current.Calc_P.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_Q, cj).Value = cSE.Skill_Current.Calc_Q.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_R, cj).Value = cSE.Skill_Current.Calc_R.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F2, cj).Value = cSE.Skill_Current.Calc_F.ToString.PadLeft(2)
 
                         'ｻﾏﾘ
-                        Me._grdInfo.Item(10, cj).Value = cSE.Skill_Current.a
+                        Me._grdInfo.Item(COL_SKILL, cj).Value = cSE.Skill_Current.a
 
                         cs_ = New DataGridViewCellStyle
                         cs_.Font = New Font("ＭＳ ゴシック", 11)
@@ -540,25 +540,25 @@ Public Class RaceInfo
                         ' before the colour lookup.
                         Me.FillSkillColor(CInt(cSE.Skill_Preview.a), cs_)
                         cs_.Alignment = DataGridViewContentAlignment.MiddleRight
-                        .Rows(cj).Cells(8).Style = cs_
+                        .Rows(cj).Cells(COL_SKILL_PRE).Style = cs_
 
                         cs_ = New DataGridViewCellStyle
                         cs_.Font = New Font("ＭＳ ゴシック", 11)
                         Me.FillSkillColor(CInt(cSE.Skill_Current.a), cs_)
                         cs_.Alignment = DataGridViewContentAlignment.MiddleRight
-                        .Rows(cj).Cells(10).Style = cs_
+                        .Rows(cj).Cells(COL_SKILL).Style = cs_
 
                         cs_ = New DataGridViewCellStyle
                         '能力査定
                         If cSE.Updown > 0 Then
                             cs_.ForeColor = Color.Blue
-                            Me._grdInfo.Item(11, cj).Value = "↑" & Math.Abs(cSE.Updown).ToString
+                            Me._grdInfo.Item(COL_SKILL_UPDOWN, cj).Value = "↑" & Math.Abs(cSE.Updown).ToString
                         ElseIf cSE.Updown < 0 Then
                             cs_.ForeColor = Color.Red
-                            Me._grdInfo.Item(11, cj).Value = "↓" & Math.Abs(cSE.Updown).ToString
+                            Me._grdInfo.Item(COL_SKILL_UPDOWN, cj).Value = "↓" & Math.Abs(cSE.Updown).ToString
                         End If
                         cs_.Alignment = DataGridViewContentAlignment.MiddleCenter
-                        .Rows(cj).Cells(11).Style = cs_
+                        .Rows(cj).Cells(COL_SKILL_UPDOWN).Style = cs_
 
                         'コメント
                         Select Case cSE.Skill_Current.Comment
@@ -581,7 +581,7 @@ Public Class RaceInfo
                                 str = Nothing
                         End Select
 
-                        Me._grdInfo.Item(12, cj).Value = str
+                        Me._grdInfo.Item(COL_SKILL_COMMENT, cj).Value = str
                         ' FillCellColorComment replaces the cell style wholesale.
                         Me.FillCellColorComment(cSE.Skill_Current.Comment, 12, cj)
                     End If
@@ -590,14 +590,14 @@ Public Class RaceInfo
 
                 ' Column 51 is 前走 and 52 is 前々走. From 53 on, the count is the column minus 50,
                 ' e.g. 53 becomes "3走前".
-                For cl = 51 To .ColumnCount - 1
+                For cl = COL_PILLAR To .ColumnCount - 1
                     Select Case cl
-                        Case 51
+                        Case COL_PILLAR
                             str = "前走"
-                        Case 52
+                        Case COL_PILLAR + 1
                             str = "前々走"
                         Case Else
-                            str = CStr((cl - 51) + 1) & "走前"
+                            str = CStr((cl - COL_PILLAR) + 1) & "走前"
                     End Select
                     .Columns(cl).DefaultCellStyle.WrapMode = DataGridViewTriState.True
                     .Columns(cl).HeaderText = str
@@ -869,7 +869,7 @@ Public Class RaceInfo
                         sBuff = objFile.ReadLine
 
                         ' Lines of 20 characters or fewer are skipped without parsing.
-                        If sBuff.Length > 20 Then
+                        If sBuff.Length > LIMIT_LEN Then
                             Try
                                 cSE = New JV_SE(sBuff)
                                 ' Dates are compared as fixed-width yyyyMMdd strings, so

@@ -28,24 +28,24 @@ Public Class Skill
             'B:休養  ？
             'C:格上挑戦 ◎ 
             'D:鉄板  ■
-            If Calc_A = 0 And Calc_B = 0 And Calc_C = 0 Then Return 4
+            If Calc_A = 0 And Calc_B = 0 And Calc_C = 0 Then Return CommentMode.CM_NONE
 
             'D:鉄板  ■
-            If (Calc_R = 5 And Calc_F = 5) Or (Calc_R = 6 And Calc_F = 5) Or (Calc_R = 6 And Calc_F = 6) Then Return 0
+            If (Calc_R = 5 And Calc_F = 5) Or (Calc_R = 6 And Calc_F = 5) Or (Calc_R = 6 And Calc_F = 6) Then Return CommentMode.CM_ANAUMA
 
             ' The rules are tried in order and the first match wins, so reordering them changes
             ' the mark when several rules match.
-            If Calc_R = 1 And (Calc_F = 8 Or Calc_F = 9) Then Return 1
+            If Calc_R = 1 And (Calc_F = 8 Or Calc_F = 9) Then Return CommentMode.CM_GEKISOU
 
-            If (Calc_R = 4 And Calc_F = 4) Or (Calc_R = 3 And Calc_F = 3) Or (Calc_R = 2 And Calc_F = 2) Then Return 2
+            If (Calc_R = 4 And Calc_F = 4) Or (Calc_R = 3 And Calc_F = 3) Or (Calc_R = 2 And Calc_F = 2) Then Return CommentMode.CM_TYUI
 
             If Calc_G <> 0 And Calc_H <> 0 And Calc_I <> 0 Then
-                If (Calc_G > Calc_H And Calc_H > Calc_I) Or (Calc_G = 1 And Calc_H = 2 And Calc_I = 1) Or (Calc_G = 1 And Calc_H = 3 And Calc_I = 1) Then Return 3
+                If (Calc_G > Calc_H And Calc_H > Calc_I) Or (Calc_G = 1 And Calc_H = 2 And Calc_I = 1) Or (Calc_G = 1 And Calc_H = 3 And Calc_I = 1) Then Return CommentMode.CM_TYOUSI_P
             End If
 
-            If Calc_R = 1 And Calc_F = 6 Then Return 5
+            If Calc_R = 1 And Calc_F = 6 Then Return CommentMode.CM_TEPPAN
 
-            Return 4
+            Return CommentMode.CM_NONE
         End Get
     End Property
 

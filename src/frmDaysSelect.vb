@@ -196,7 +196,7 @@ Public Class frmDaysSelect
                 While sr.EndOfStream = False
                     sLine = sr.ReadLine()
                     ' Lines of 20 characters or fewer are skipped.
-                    If sLine.Length > 20 Then
+                    If sLine.Length > LIMIT_LEN Then
                         Try
                             YS = New JV_YS(sLine)
                             _YS.Add(YS)

@@ -242,7 +242,7 @@ Partial Public Class frmMain
 
             TabDaysHideOrDisp(True)
             tabRaces.SelectedIndex = 0
-            PlaySound("notify.wav", 0, 1)       '終わったよ
+            PlaySound("notify.wav", 0, Flags.SND_ASYNC)       '終わったよ
         Catch ex As Exception
             MessageBox.Show("ﾏｲﾆﾝｸﾞ予想上位取得に失敗。" & vbCrLf & ex.Message, "ﾏｲﾆﾝｸﾞ予想上位取得に失敗", MessageBoxButtons.OK, MessageBoxIcon.Error)
             LogOut("○今週開催のﾏｲﾆﾝｸﾞ予想上位取得に失敗。-MiningThisWeek", ex.Message)
@@ -288,37 +288,37 @@ Partial Public Class frmMain
             ' This mode shows 32 to 50 and leaves the other columns as they were.
             If ShowALL Then
                 '全部
-                For lngCnt As Integer = 32 To 50
+                For lngCnt As Integer = COL_CALC_A To COL_CALC_F2
                     .Columns(lngCnt).Visible = True
                 Next lngCnt
             Else
                 '拡張以降
-                For lngCnt As Integer = 13 To 50
+                For lngCnt As Integer = COL_CALC_START To COL_CALC_END
                     .Columns(lngCnt).Visible = False
                 Next lngCnt
                 '基本項目
-                For lngCnt As Integer = 49 To 50
+                For lngCnt As Integer = COL_CALC_R To COL_CALC_F2
                     .Columns(lngCnt).Visible = True
                 Next lngCnt
                 '算出項目
                 If chkShowCalc.Checked Then
-                    For lngCnt As Integer = 38 To 40
+                    For lngCnt As Integer = COL_CALC_G To COL_CALC_I
                         .Columns(lngCnt).Visible = True
                     Next lngCnt
                 End If
             End If
             'マイニング
             If chkShowMining.Checked Then
-                .Columns(4).Visible = True
-                .Columns(5).Visible = True
+                .Columns(COL_MINING).Visible = True
+                .Columns(COL_MINING_TIME).Visible = True
             Else
-                .Columns(4).Visible = False
-                .Columns(5).Visible = False
+                .Columns(COL_MINING).Visible = False
+                .Columns(COL_MINING_TIME).Visible = False
             End If
             '使ってない項目
-            .Columns(9).Visible = False '距離変更
-            .Columns(46).Visible = False '斜行
-            .Columns(27).Visible = False '見習い
+            .Columns(COL_SKILL_PRE_COMMENT).Visible = False '距離変更
+            .Columns(COL_CALC_O).Visible = False '斜行
+            .Columns(COL_CALC_O_PRE).Visible = False '見習い
             .ResumeLayout()
         End With
 

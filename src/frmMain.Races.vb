@@ -31,7 +31,7 @@ Partial Public Class frmMain
             ' PreSEs columns start at grid column 51, so grid column 53 reads PreSEs column 2. A
             ' cell left of column 51 gives a negative index, the array access throws, and the
             ' Catch below shows the help-bar message.
-            Dim iColIndex As Integer = grdScan.SelectedCells(0).ColumnIndex - 51
+            Dim iColIndex As Integer = grdScan.SelectedCells(0).ColumnIndex - COL_PILLAR
             Dim CurRaceinfo As RaceInfo = CType(grdScan.Tag, RaceInfo)
 
             'SE情報のある列をスクロールすると、左の列はSE情報でなくHN情報になるため
@@ -88,16 +88,16 @@ Partial Public Class frmMain
                     iSortCol = 2
                     SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortMining
-                    iSortCol = 4
+                    iSortCol = COL_MINING
                     SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortNo
-                    iSortCol = 6
+                    iSortCol = COL_CYAKU
                     SortOrder = ListSortDirection.Ascending
                 Case SortMode.SortSkill
-                    iSortCol = 10
+                    iSortCol = COL_SKILL
                     SortOrder = ListSortDirection.Descending
                 Case Else
-                    iSortCol = 10
+                    iSortCol = COL_SKILL
                     SortOrder = ListSortDirection.Descending
             End Select
 
@@ -656,7 +656,7 @@ Partial Public Class frmMain
                     strFiltered = sr.ReadLine
                     ' Lines of 20 characters or fewer are skipped. A line JV_YS cannot parse is
                     ' logged and skipped without stopping the rest of the file.
-                    If strFiltered.Length > 20 Then
+                    If strFiltered.Length > LIMIT_LEN Then
                         Try
                             csvYS = New JV_YS(strFiltered)
                             arrScanYS.Add(csvYS)

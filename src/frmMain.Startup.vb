@@ -114,7 +114,7 @@ Partial Public Class frmMain
                 barHelp.Text = Nothing
                 Me.Enabled = True
                 '終了通知サウンドを鳴らす
-                PlaySound("notify.wav", 0, 1)
+                PlaySound("notify.wav", 0, Flags.SND_ASYNC)
 
                 ' frmSplash must already exist here; every Load mode creates it before starting
                 ' the download.
