@@ -567,10 +567,10 @@ Public Class JV_SE
     Private _Calc_Pre2 As Long
     Private _Calc_Pre1 As Long
     Private _Skill_Current As Skill
-    Private _Skill_Preview As Skill
+    Private _Skill_Previous As Skill
     ''' <summary>
     ''' Pre1 goes into the newest slot (Calc_C) of Skill_Current, and Pre4 goes only into
-    ''' Skill_Preview. Every setter reruns ReCalc, so both Skill objects always reflect all four
+    ''' Skill_Previous. Every setter reruns ReCalc, so both Skill objects always reflect all four
     ''' values.
     ''' </summary>
     Public Property Calc_Pre4() As Long
@@ -612,7 +612,7 @@ Public Class JV_SE
         End Set
     End Property
     ''' <summary>
-    ''' Skill_Preview gets the same window moved one race back, Pre4/Pre3/Pre2 instead of
+    ''' Skill_Previous gets the same window moved one race back, Pre4/Pre3/Pre2 instead of
     ''' Pre3/Pre2/Pre1. The two therefore differ by exactly the newest race.
     ''' </summary>
     Private Sub ReCalc()
@@ -620,25 +620,25 @@ Public Class JV_SE
         _Skill_Current.Calc_B = _Calc_Pre2
         _Skill_Current.Calc_C = _Calc_Pre1
 
-        _Skill_Preview.Calc_A = _Calc_Pre4
-        _Skill_Preview.Calc_B = _Calc_Pre3
-        _Skill_Preview.Calc_C = _Calc_Pre2
+        _Skill_Previous.Calc_A = _Calc_Pre4
+        _Skill_Previous.Calc_B = _Calc_Pre3
+        _Skill_Previous.Calc_C = _Calc_Pre2
     End Sub
     Public ReadOnly Property Skill_Current() As Skill
         Get
             Return _Skill_Current
         End Get
     End Property
-    Public ReadOnly Property Skill_Preview() As Skill
+    Public ReadOnly Property Skill_Previous() As Skill
         Get
-            Return _Skill_Preview
+            Return _Skill_Previous
         End Get
     End Property
     Public ReadOnly Property Updown() As Long
         Get
             ' Positive when the form value rose with the newest race. For example, 47 now against
             ' 40 before gives 7. Scores not yet set count as 0.
-            Return _Skill_Current.a() - _Skill_Preview.a
+            Return _Skill_Current.a() - _Skill_Previous.a
         End Get
     End Property
 #End Region
@@ -744,7 +744,7 @@ Public Class JV_SE
         ' Both Skill objects start with all three inputs at 0, so Comment reads 4 until scores are
         ' set.
         _Skill_Current = New Skill
-        _Skill_Preview = New Skill
+        _Skill_Previous = New Skill
     End Sub
 
     'http://msdn.microsoft.com/ja-jp/library/system.icomparable.compareto.aspx

@@ -489,27 +489,27 @@ Public Class RaceInfo
                             If cl > .ColumnCount - 1 Then Exit For
                         Next
 
-                        Me._grdInfo.Item(COL_CALC_A_PRE, cj).Value = cSE.Skill_Preview.Calc_A.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_B_PRE, cj).Value = cSE.Skill_Preview.Calc_B.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_C_PRE, cj).Value = cSE.Skill_Preview.Calc_C.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_D_PRE, cj).Value = cSE.Skill_Preview.Calc_D.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_E_PRE, cj).Value = cSE.Skill_Preview.Calc_E.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_F_PRE, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_G_PRE, cj).Value = cSE.Skill_Preview.Calc_G.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_H_PRE, cj).Value = cSE.Skill_Preview.Calc_H.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_I_PRE, cj).Value = cSE.Skill_Preview.Calc_I.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_J_PRE, cj).Value = cSE.Skill_Preview.Calc_J.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_K_PRE, cj).Value = cSE.Skill_Preview.Calc_K.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_L_PRE, cj).Value = cSE.Skill_Preview.Calc_L.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_M_PRE, cj).Value = cSE.Skill_Preview.Calc_M.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_N_PRE, cj).Value = cSE.Skill_Preview.Calc_N.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_O_PRE, cj).Value = cSE.Skill_Preview.Calc_O.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_P_PRE, cj).Value = cSE.Skill_Preview.Calc_P.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_Q_PRE, cj).Value = cSE.Skill_Preview.Calc_Q.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_R_PRE, cj).Value = cSE.Skill_Preview.Calc_R.ToString.PadLeft(2)
-                        Me._grdInfo.Item(COL_CALC_F2_PRE, cj).Value = cSE.Skill_Preview.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_A_PRE, cj).Value = cSE.Skill_Previous.Calc_A.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_B_PRE, cj).Value = cSE.Skill_Previous.Calc_B.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_C_PRE, cj).Value = cSE.Skill_Previous.Calc_C.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_D_PRE, cj).Value = cSE.Skill_Previous.Calc_D.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_E_PRE, cj).Value = cSE.Skill_Previous.Calc_E.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F_PRE, cj).Value = cSE.Skill_Previous.Calc_F.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_G_PRE, cj).Value = cSE.Skill_Previous.Calc_G.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_H_PRE, cj).Value = cSE.Skill_Previous.Calc_H.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_I_PRE, cj).Value = cSE.Skill_Previous.Calc_I.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_J_PRE, cj).Value = cSE.Skill_Previous.Calc_J.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_K_PRE, cj).Value = cSE.Skill_Previous.Calc_K.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_L_PRE, cj).Value = cSE.Skill_Previous.Calc_L.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_M_PRE, cj).Value = cSE.Skill_Previous.Calc_M.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_N_PRE, cj).Value = cSE.Skill_Previous.Calc_N.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_O_PRE, cj).Value = cSE.Skill_Previous.Calc_O.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_P_PRE, cj).Value = cSE.Skill_Previous.Calc_P.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_Q_PRE, cj).Value = cSE.Skill_Previous.Calc_Q.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_R_PRE, cj).Value = cSE.Skill_Previous.Calc_R.ToString.PadLeft(2)
+                        Me._grdInfo.Item(COL_CALC_F2_PRE, cj).Value = cSE.Skill_Previous.Calc_F.ToString.PadLeft(2)
 
-                        Me._grdInfo.Item(COL_SKILL_PRE, cj).Value = cSE.Skill_Preview.a
+                        Me._grdInfo.Item(COL_SKILL_PRE, cj).Value = cSE.Skill_Previous.a
 
                         Me._grdInfo.Item(COL_CALC_A, cj).Value = cSE.Skill_Current.Calc_A.ToString.PadLeft(2)
                         Me._grdInfo.Item(COL_CALC_B, cj).Value = cSE.Skill_Current.Calc_B.ToString.PadLeft(2)
@@ -538,7 +538,7 @@ Public Class RaceInfo
                         cs_.Font = New Font("ＭＳ ゴシック", 11)
                         ' The rating goes through CInt, so a fractional value is rounded
                         ' before the colour lookup.
-                        Me.FillSkillColor(CInt(cSE.Skill_Preview.a), cs_)
+                        Me.FillSkillColor(CInt(cSE.Skill_Previous.a), cs_)
                         cs_.Alignment = DataGridViewContentAlignment.MiddleRight
                         .Rows(cj).Cells(COL_SKILL_PRE).Style = cs_
 
